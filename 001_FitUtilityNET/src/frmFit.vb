@@ -206,7 +206,7 @@ Friend Class frmFit
         AllFits.Clear()
         cmbCurrentFit.SelectedIndex = 1
 
-        grfData.PeData.Subsets = AllFits.Count
+        grfData.PeData.Subsets = 1 + AllFits.Count
 
     End Sub
 
@@ -455,7 +455,7 @@ Friend Class frmFit
             .PeData.ScaleForXData = 0
             .PeData.ScaleForYData = 0
             .PeData.Points = UBound(XData) + 1
-            .PeData.Subsets = AllFits.Count - 1
+            .PeData.Subsets = 1 + AllFits.Count
             .PeColor.SubsetColors(0) = Color.Black
             .PePlot.SubsetLineTypes(0) = CType(2, LineType)
             .PePlot.SubsetPointTypes(0) = CType(7, PointType)

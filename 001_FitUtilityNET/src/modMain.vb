@@ -206,9 +206,12 @@ Module modMain
             pts(i) = CSng(fit(i + 1))
         Next i
 
-        gFrmFit.PlotFit(gFrmFit.cmbCurrentFit.SelectedIndex, pts)
+        ' A stored fit is list item n + 2; a new fit is the last one added.
+        Dim fitNum As Integer = gFrmFit.cmbCurrentFit.SelectedIndex - 2
+        If fitNum < 0 Then fitNum = AllFits.Count - 1
+        gFrmFit.PlotFit(fitNum, pts)
         ' DoEvents and the delay let each step be drawn before the fit continues.
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         System.Threading.Thread.Sleep(CInt(gStepDelaymS))
     End Sub
     Public Function gUserMsgBox(ByRef prompt As String, Optional ByRef buttons As MsgBoxStyle = MsgBoxStyle.Information, Optional ByRef title As String = "FitUtility", Optional ByRef features As Integer = 0) As MsgBoxResult

@@ -646,6 +646,14 @@ Imports System.Runtime.InteropServices
     End Sub
     Public Event EESendInitiate()
 #Region "EE Enumeration Declarations"
+    'SPI EEPROM fields the calibration panels address (clsPulser.EEspiFields): DAC gain, comparator
+    'offset/gain (add CompGainSelecT; L = increased range), comparator gain sign = scan direction
+    Public Const eVCalGain As Short = clsPulser.EEspiFields.DACGAIN
+    Public Const eVCompOS As Short = clsPulser.EEspiFields.Compoffs0
+    Public Const eVCompGain As Short = clsPulser.EEspiFields.compgain0
+    Public Const eVCompOSL As Short = clsPulser.EEspiFields.CompOffs1Res2
+    Public Const eVCompGainL As Short = clsPulser.EEspiFields.CompGain1Res2
+    Public Const eVCompRef As Short = clsPulser.EEspiFields.compgain0
 
     Public Enum EETYPE As Byte
         SPI

@@ -1008,6 +1008,29 @@ Partial Public Class clsPulser
         SerialNumber = EEI2C.EEGetField(EEi2cFields.BRDSN)
     End Function
 
+    'I2C EEPROM (board id, serial, revision) beside the SPI one (calibration), CRC in row 1 of both
+    Private Sub InitEEPROM()
+        EEI2C = New EEPROM With {.AddressType = EEPROM.EETYPE.EEI2C, .Address = &H8001, .SubAddress = 0, .CRCField = EEi2cFields.CRCField, .ID = "STTPulser I2C"}
+        For Each f As EEi2cFields In [Enum].GetValues(GetType(EEi2cFields)) : EEI2C.AddItem(f.ToString, "") : Next
+        EESPI = New EEPROM With {.AddressType = EEPROM.EETYPE.SPI, .Address = &H8002, .CRCField = EEspiFields.CRCField, .ID = "STTPulser SPI"}
+        For Each f As EEspiFields In [Enum].GetValues(GetType(EEspiFields)) : EESPI.AddItem(f.ToString, If(f > EEspiFields.CRCField, "0", "")) : Next
+    End Sub
+
+    ReadOnly Property PulserType() As iQSTPulser.PulserSysType
+        Get
+            PulserType = iQSTPulser.PulserSysType.SingleOutputPulserSys 'bias through the host
+        End Get
+    End Property
+
+    'this board keeps no custom values
+    Function GetCustom(ByVal id As String) As String
+        GetCustom = ""
+    End Function
+
+    Public Enum iTestMode As Short
+        XXTSS = TstMode.FourPhase 'repeated four-phase pattern
+    End Enum
+
     Friend Function ScanPulsers(ByVal targetSN As String, Optional ByRef AllPulsers() As String = Nothing) As Boolean
         Dim strdet() As String = Nothing
         Dim I As Short

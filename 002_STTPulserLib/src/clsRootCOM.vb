@@ -29,7 +29,7 @@ Public Class clsRootCOM
         End Get
     End Property
 
-    Default Public ReadOnly Property RegValue(ByVal Addr As UInt16, ByVal Mask As UInt16) As UInt16
+    Default Public ReadOnly Property Item(ByVal Addr As UInt16, Optional ByVal Mask As UInt16 = &HFFFF) As UInt16
         Get
             ' Register addresses start at &H8000, so the image index is Addr - 32768; &HF002 maps
             ' to index 28674. A lower address gives a negative index and throws here.
@@ -76,7 +76,7 @@ Public Class clsRootCOM
 
 
     ''' <summary>
-    ''' Block writes do not update RegImg, so RegValue and SetRegB do not see these words.
+    ''' Block writes do not update RegImg, so Item and SetRegB do not see these words.
     ''' </summary>
     Public Sub SetRegBlock(ByVal Addr As UInt16, ByRef buffer() As UInt16, Optional ByRef ResetCS As Int16 = 1)
         Try

@@ -17,9 +17,9 @@ Public Class clsUSBUCom
     Private Declare Function OpenUSBHandle Lib "ISIUCom" (ByVal lpFileName As String) As UInt32
     Private Declare Sub CloseUSBHandle Lib "ISIUCom" (ByVal uHandle As UInt32)
     Private Declare Function SingleUSBWrite Lib "ISIUCom" Alias "SingleWrite" (ByVal uHandle As UInt32, ByVal Addr As UInt16, ByVal data As UInt16) As Boolean
-    Private Declare Function BurstUSBRead Lib "ISIUCom" Alias "BurstFifoRead" (ByVal uHandle As UInt32, ByVal Addr As UInt16, ByRef DataLen As UInt32, ByVal DataPtr As UInt32) As Integer
+    Private Declare Function BurstUSBRead Lib "ISIUCom" Alias "BurstFifoRead" (ByVal uHandle As UInt32, ByVal Addr As UInt16, ByRef DataLen As UInt32, ByVal DataPtr As IntPtr) As Integer
     Private Declare Function BurstUSBReadSpecial Lib "ISIUCom" Alias "BurstFifoReadSpecial" (ByVal uHandle As UInt32, ByVal Addr As UInt16, ByRef DataLen As UInt32, ByVal DataPtr As Int32) As Integer
-    Private Declare Function BurstUSBWrite Lib "ISIUCom" Alias "BurstFifoWrite" (ByVal uHandle As UInt32, ByVal Addr As UInt16, ByRef DataLen As UInt32, ByVal DataPtr As UInt32) As Integer
+    Private Declare Function BurstUSBWrite Lib "ISIUCom" Alias "BurstFifoWrite" (ByVal uHandle As UInt32, ByVal Addr As UInt16, ByRef DataLen As UInt32, ByVal DataPtr As IntPtr) As Integer
     Private Declare Function SingleUSBRead Lib "ISIUCom" Alias "SingleRead" (ByVal uHandle As UInt32, ByVal Addr As UInt16, ByRef data As UInt16) As Boolean
     Private Declare Function GetDevDescr Lib "ISIUCom" (ByVal uHandle As UInt32, ByRef VendorID As UInt32, ByRef ProductID As UInt32) As Boolean
     Private Declare Sub SetSlowIO Lib "ISIUCom" (ByVal uHandle As UInt32, ByVal ValToSet As Boolean, ByVal bypassSW As Boolean)
@@ -64,7 +64,7 @@ Public Class clsUSBUCom
         ' writes through its address. It must be freed after every call.
         handle = System.Runtime.InteropServices.GCHandle.Alloc(buffer, GCHandleType.Pinned)
         ' DataLen is a count of 16-bit words, not bytes.
-        WriteBack = BurstUSBWrite(hDriver, Addr, UBound(buffer) + 1, CInt(handle.AddrOfPinnedObject))
+        WriteBack = BurstUSBWrite(hDriver, Addr, UBound(buffer) + 1, handle.AddrOfPinnedObject)
         handle.Free()
         imbusy = False
         Return WriteBack
@@ -76,7 +76,7 @@ Public Class clsUSBUCom
         SetA3Instr(hDriver, Not (ResetCS = 0))
         imbusy = True
         handle = System.Runtime.InteropServices.GCHandle.Alloc(buffer, GCHandleType.Pinned)
-        Readback = BurstUSBRead(hDriver, Addr, UBound(buffer) + 1, CInt(handle.AddrOfPinnedObject))
+        Readback = BurstUSBRead(hDriver, Addr, UBound(buffer) + 1, handle.AddrOfPinnedObject)
         handle.Free()
         imbusy = False
         Return Readback

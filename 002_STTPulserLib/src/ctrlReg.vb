@@ -32,13 +32,14 @@ Partial Public Class ctrlReg
 
     Dim DBPtr As OleDbConnection
     Public Sub SetDBase()                                    'Call to set up local DB Ptr. object
+        Try
         Dim _sb As OleDbConnectionStringBuilder = New OleDbConnectionStringBuilder
         Dim _Cmd As OleDbCommand = New OleDbCommand
-        Try
             DBPtr = New OleDbConnection
             _sb.Provider = "Microsoft.Jet.OLEDB.4.0"
             _sb.DataSource = AppDataPath & "\STTPulser.mda"
             DBPtr.ConnectionString = _sb.ConnectionString
+        Catch ex As NotImplementedException 'no OleDb on this platform: no database, as when it is missing
         Catch ex As Exception
             gUserMsgBox(errModID + "SetDBase" + ex.Message, MsgBoxStyle.OkOnly, "STTPulser")
         End Try

@@ -339,7 +339,7 @@ EndOfFor:
 			DiagPlot.Show()
 			Application.DoEvents()
 			' Modes 0 and 1 step the register at offset 2 and record DirectDAC. Modes 2 and 3 step
-			' offset 35 and record CompThresh(0).
+			' offset 35 and record ComparatorThreshold(0).
 			If cmbScanMode.SelectedIndex < 2 Then
 				SearchStep = 2
 			Else
@@ -351,7 +351,7 @@ EndOfFor:
 			If inc = 0 Then inc = -1
 
 			Addr = DeviceObj.BaseAddress
-			DeviceObj.CompThresh(0) = CSng(txtComThresh(2).Text)
+			DeviceObj.ComparatorThreshold(0) = CSng(txtComThresh(2).Text)
 			ScanStart = DeviceObj.Root.GetRegWord(CUShort(Addr + SearchStep))
 			' The comparator state at the start is the reference. Each scan stops at the first
 			' code where the state differs.
@@ -375,7 +375,7 @@ EndOfFor:
 					If cmbScanMode.SelectedIndex < 2 Then
 						data = DeviceObj.DirectDAC
 					Else
-						data = DeviceObj.CompThresh(0)
+						data = DeviceObj.ComparatorThreshold(0)
 					End If
 					DiagPlot.AddSample(data)
 					' Only the first crossing sets the start of later scans: a crossing at 2000
@@ -396,7 +396,7 @@ EndOfFor:
 					If cmbScanMode.SelectedIndex < 2 Then
 						data = DeviceObj.DirectDAC
 					Else
-						data = DeviceObj.CompThresh(0)
+						data = DeviceObj.ComparatorThreshold(0)
 					End If
 					DiagPlot.AddSample(data)
 					If idx = 0 Then

@@ -17,7 +17,7 @@ Partial Friend Class frmPulserDiag
 	''' parsed as the answer to this one.
 	''' </summary>
 	Function FlukeRead(ByRef command As String) As String
-		Dim st As New CStopWatchMM
+		Dim st As New Quasi97.CStopWatchMM
 		FlukeRead = ""
 		Try
 			com232.DiscardInBuffer()
@@ -110,8 +110,8 @@ Partial Friend Class frmPulserDiag
 	''' Returns 0 unless a user message is shown, in which case it returns that message box's result
 	''' so the caller can test for Cancel.
 	''' </summary>
-	Private Function PrepareInputDevice(ByRef Disconnect As Boolean, ByRef VnI As Boolean, ByRef RNG As Single, ByRef USerMessage As String) As Integer
-		Dim st As New CStopWatchMM
+	Private Function PrepareInputDevice(ByRef Disconnect As Boolean, ByRef VnI As Boolean, Optional ByRef RNG As Single = 0, Optional ByRef USerMessage As String = "") As Integer
+		Dim st As New Quasi97.CStopWatchMM
 		PrepareInputDevice = 0
 		Try
 			Select Case cmbManual.SelectedIndex
@@ -167,7 +167,7 @@ Partial Friend Class frmPulserDiag
 			ExceptionHandler(ex, errModID, "Prepareinputdevice")
 		End Try
 	End Function
-	Private Function GetInputValue(ByRef ctrl As System.Windows.Forms.TextBox, ByRef stringforuser As String, Optional ByRef avg As Short = 1) As String
+	Private Function GetInputValue(ByRef ctrl As System.Windows.Forms.TextBox, Optional ByRef stringforuser As String = "", Optional ByRef avg As Short = 1) As String
 		Dim vRange() As Double = Nothing
 		Select Case cmbManual.SelectedIndex
 			Case 1
@@ -175,10 +175,10 @@ Partial Friend Class frmPulserDiag
 				' Instrument readings are scaled by 1000, e.g. 0.0123 becomes 12.3, and the box
 				' shows them to three decimals.
 				GetInputValue = Val(FlukeRead("VAL?")) * 1000
-				ctrl.Text = Math.Round(GetInputValue, 3)
+				ctrl.Text = Math.Round(CDbl(GetInputValue), 3)
 			Case 2
 				GetInputValue = AgilentTool.Measure(vRange, 1) * 1000
-				ctrl.Text = Math.Round(GetInputValue, 3)
+				ctrl.Text = Math.Round(CDbl(GetInputValue), 3)
 			Case Else
 				ctrl.SelectionStart = 0
 				ctrl.SelectionLength = Len(ctrl.Text)
@@ -228,6 +228,7 @@ Partial Friend Class frmPulserDiag
 		Else
 			' Toggles a between 0 and 1 so the indicator blinks green and yellow while the test
 			' runs.
+			Static a As Short
 			a = (a + 1) Mod 2
 			shpPulser.ForeColor = IIf(a, System.Drawing.Color.Green, System.Drawing.Color.Yellow)
 
@@ -247,8 +248,8 @@ Partial Friend Class frmPulserDiag
 		End If
 	End Sub
 	Private Sub Updatecomparator(ByRef Index As UShort)
-		DeviceObj.Comparator(Index) = Single.Parse(txtComThresh(Index).Text)
-		txtComThresh(Index).Text = Round(DeviceObj.Comparator(Index), 2).ToString
+		DeviceObj.ComparatorThreshold(Index) = Single.Parse(txtComThresh(Index).Text)
+		txtComThresh(Index).Text = Round(DeviceObj.ComparatorThreshold(Index), 2).ToString
 		' Only indexes below 2 show a register; index 1 reads BaseAddress + &H22 + 1, the same
 		' register DetermineCompCalRange drives.
 		If Index < 2 Then lblCompThreshHex.Text = "0x" & DeviceObj.Root.GetRegB(DeviceObj.BaseAddress + &H22S + Index, &HFFF).ToString("X3")

@@ -11,6 +11,10 @@ Friend Class frmSTTRAMCTRL
 
     Public DeviceObj As clsPulser
 
+    Private Enum EEFields As Short
+        VoltageMult = clsPulser.EEspiFields.DACGAIN 'DAC counts per mV of bias
+    End Enum
+
 
     Private Sub cmdCalAmp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCalAmp.Click
         Dim oldamp, oldresistance As Int16

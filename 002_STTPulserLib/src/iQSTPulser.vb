@@ -20,6 +20,8 @@ Public Interface iQSTPulser
     Enum PulserSysType As Byte
         eISI
         eExtGen
+        SingleOutputPulserSys = eISI
+        DualOutputPulserSys = eExtGen
     End Enum
 End Interface
 

@@ -939,7 +939,7 @@ Partial Public Class clsPulser
                 ReadResistance = QST.QSTHardware.HReadRes(MeasChannel, Avg, QST.QSTHardware.GetBias(MeasChannel) * 0.001, 0, 0, 0, 0)
             End If
         Catch ex As Exception
-            ExceptionHandler(ex, "ReadResistance", errModID)
+            ExceptionHandler(ex, errModID, "ReadResistance")
             ReadResistance = 0
         End Try
     End Function
@@ -1282,7 +1282,7 @@ Partial Public Class clsPulser
         Dim addrthr As UInt16
 
         Dim compst As Short, dir As Short
-        Dim tvalu As UInt16
+        Dim tvalu As Integer
         Dim vme As UInt16
 
         Try
@@ -1690,7 +1690,7 @@ Partial Public Class clsPulser
 
             regress.RegressionLin(biasred, biasredvadj, biasred.Length - 1, slope, Offset, qparam)
 
-            If (qparam ^ 2) > 0.85 And slope <> 0 Then
+            If (qparam ^ 2) > 0.85 And Offset <> 0 Then 'Offset holds the fit's slope (RegressionLin gives the intercept first)
                 vAdj = Math.Round(((Me.RRef + ROut()) * slope), 8)
                 Return True
             Else

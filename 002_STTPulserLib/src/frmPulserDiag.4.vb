@@ -353,8 +353,8 @@ Partial Friend Class frmPulserDiag
 				lstStatus.Items.Insert(0, "Number of calibration points should be more than 2")
 				Exit Sub
 			End If
-			ReDim InpV(NumSteps - 1)
-			ReDim OpV(NumSteps - 1)
+			ReDim InpV(NumSteps)
+			ReDim OpV(NumSteps)
 
 			If PrepareInputDevice(False, True, 10, "Please ensure that there is no load. Also the Rref and Rout are set in the eeprom") = MsgBoxResult.Cancel Then Exit Sub
 

@@ -12,7 +12,18 @@ Module modMain
     Public Const Manufacturer As String = "Contoso Instruments"
     Friend QSt As Object
 
-    Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
+    'Windows' profile API (kernel32) is not there under Mono: the same key update of an INI file in code
+    Public Function WritePrivateProfileString(ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
+        Dim lines As New List(Of String)(If(IO.File.Exists(lpFileName), IO.File.ReadAllLines(lpFileName), New String() {}))
+        If Not lines.Contains("[" & lpApplicationName & "]") Then lines.Add("[" & lpApplicationName & "]")
+        Dim sec As Integer = lines.IndexOf("[" & lpApplicationName & "]") + 1
+        Dim last As Integer = lines.FindIndex(sec, Function(l) l.StartsWith("["))
+        If last < 0 Then last = lines.Count
+        Dim k As Integer = lines.FindIndex(sec, last - sec, Function(l) l.StartsWith(lpKeyName & "="))
+        If k < 0 Then lines.Insert(last, lpKeyName & "=" & lpString) Else lines(k) = lpKeyName & "=" & lpString
+        IO.File.WriteAllLines(lpFileName, lines)
+        Return 1
+    End Function
     Public Declare Function GetPrivateProfileString Lib "Kernel32" Alias "GetPrivateProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
 
     Sub Main()

@@ -48,7 +48,9 @@ Public Class Application
 
     Private disposedValue As Boolean = False        ' To detect redundant calls
     ''' <summary>
-    ''' Byte values follow declaration order, RD = 0 through elgd = 5.
+    ''' Byte values follow declaration order, RD = 0 through elgd = 5. LeftChannel and RightChannel
+    ''' are the pulser channels 0 and 1, Off is MR channel 2 (both channels captured) and Base is
+    ''' the reader.
     ''' </summary>
     Public Enum Channels As Byte
         RD
@@ -57,6 +59,10 @@ Public Class Application
         elgb
         elgc
         elgd
+        LeftChannel = 0
+        RightChannel = 1
+        Off = 2
+        Base = 0
     End Enum
 
     ''' <summary>
@@ -105,6 +111,7 @@ Public Class Application
 
     Private Sub MigrateOldCtrlPanelSettings()
         Dim myTestCTRLPanel = New clsControlPanel
+        Try
         Dim oCon As OleDbConnectionStringBuilder = New OleDbConnectionStringBuilder
         ' The ACE 12.0 OLE DB provider must be installed to open the setup file.
         oCon.Provider = "Microsoft.ACE.OLEDB.12.0"
@@ -115,6 +122,8 @@ Public Class Application
             myTestCTRLPanel.RestoreCTRLParameters()
         End If
         myTestCTRLPanel.dbPTR = Nothing
+        Catch ex As NotImplementedException 'no OleDb on this platform: no setup table, the panel keeps its defaults
+        End Try
     End Sub
 
 #End Region 'Member Variables
@@ -282,6 +291,7 @@ Public Class Application
             qst.QuasiParameters.RegisterTestClassNET(clsWriteProb.SharedTestID, AssyName, AssyName & ".clsWriteProb", My.Resources.WriteProb, AssyName & ".ucWriteProb")
             qst.QuasiParameters.RegisterTestClassNET(clsSinglePulse.SharedTestID, AssyName, AssyName & ".clsSinglePulse", My.Resources.singlepulse, AssyName & ".ucSinglePulse")
             qst.QuasiParameters.RegisterTestClassNET(clsFieldWriteProb.SharedTestID, AssyName, AssyName & ".clsFieldWriteProb", My.Resources.fldwprobability, AssyName & ".ucFieldWriteProb")
+            qst.QuasiParameters.RegisterTestClassNET(clsRVHScan.SharedTestID, AssyName, AssyName & ".clsRVHScan", My.Resources.VTransf2, AssyName & ".ucRVHSCAN")
         Catch ex As Exception
             ExceptionHandler("Initialize", ex, ERRModID)
         Finally
@@ -456,6 +466,7 @@ Public Class Application
                         qst.QuasiParameters.UnregisterTestClass(clsMTJRes.SharedTestID)
                         qst.QuasiParameters.UnregisterTestClass(clsSinglePulse.SharedTestID)
                         qst.QuasiParameters.UnregisterTestClass(clsFieldWriteProb.SharedTestID)
+                        qst.QuasiParameters.UnregisterTestClass(clsRVHScan.SharedTestID)
 
                         'release default param set
                         qst.QuasiParameters.UnRegisterTest(DefaultParamSet, DefaultParamSet.TestID)

@@ -109,7 +109,6 @@ Public Class ChartOptions
     Public Sub SetDBase(ByVal DbStr As String)
         ' default routine and won't change unless the database type is changed in the future
         Dim CnstrBuild As OleDb.OleDbConnectionStringBuilder
-        CnstrBuild = New OleDb.OleDbConnectionStringBuilder With {.Provider = "Microsoft.ACE.OLEDB.12.0"}
         Try
 
             If DbStr = "" Then
@@ -118,6 +117,7 @@ Public Class ChartOptions
                 DBptr = Nothing
                 Exit Sub 'no action means we closed the DB in the calling routine
             End If
+            CnstrBuild = New OleDb.OleDbConnectionStringBuilder With {.Provider = "Microsoft.ACE.OLEDB.12.0"}
             'create a connection to the DB
             DBptr = New OleDb.OleDbConnection
             CnstrBuild.DataSource = DbStr

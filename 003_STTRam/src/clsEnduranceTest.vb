@@ -242,7 +242,7 @@ Public Class clsEnduranceTest
                             ' ms. With PW = 500, 1000 ms elapsed shows 500 repetitions.
                             QSTStat = "Cycling MTJ (" & Math.Round(VoltTimer.ElapsedTimems / ((4.0 * mvarPulseWidth) / 1000), 0) & " of " & NumofIter & ") ..."
                             ParamLoopTimer.Reset()
-                            Application.DoEvents()
+                            System.Windows.Forms.Application.DoEvents()
                         End If
                     End While
                     ' Waits one full four-phase repetition after the pulsers report done, before
@@ -269,7 +269,7 @@ Public Class clsEnduranceTest
                         If ParamLoopTimer.ElapsedTimems > 250 Then
                             QSTStat = "Cycling MTJ (" & Math.Round(VoltTimer.ElapsedTimems / ((4.0 * mvarPulseWidth) / 1000), 0) & " of " & NumofIter & ") ..."
                             ParamLoopTimer.Reset()
-                            Application.DoEvents()
+                            System.Windows.Forms.Application.DoEvents()
                         End If
                     End While
                     tdx = mvarPulseWidth * 4.0F / 1000
@@ -611,13 +611,14 @@ Public Class clsEnduranceTest
         Dim TestResults As New List(Of Short)
         Dim dbStr As String
         Dim DBptr As OleDbConnection
-        Dim Dbb As New OleDbConnectionStringBuilder
+        Dim Dbb As OleDbConnectionStringBuilder
 
-        Dim cmd As New OleDbCommand
+        Dim cmd As OleDbCommand
 
         If NewDBase = "" Then Return TestResults
 
         Try
+            Dbb = New OleDbConnectionStringBuilder : cmd = New OleDbCommand
             DBptr = New OleDbConnection
             Dbb.Provider = "Microsoft.ACE.OLEDB.12.0"
             Dbb.DataSource = NewDBase

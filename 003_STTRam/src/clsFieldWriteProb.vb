@@ -15,6 +15,8 @@ Public Class clsFieldWriteProb
         NONE = 0
         Linear
         Sharrock
+        CWS = NONE
+        Exponential = Sharrock
     End Enum
     ''' <summary>
     ''' The column and result names used as keys by AddResult and GetResult. Changing one splits the

@@ -929,7 +929,7 @@ Public Class clsRVHScan
 
 
             ' Assigned only for 1..100.
-            If ValidateItem(Value, TestID & ": Averages", 1, 100) Then
+            If ValidateItem(Of Short)(Value, TestID & ": Averages", 1, 100) Then
 
                 mvarAverages = Value
 
@@ -1788,7 +1788,7 @@ Public Class clsRVHScan
                     OldCurrentSense = Pulsers(CurChan).CurrentSenseMode
                     BiasMode = OldCurrentSense
                     If BiasMode <> VBiasMode Then
-                        GVBiasMode(VBiasMode, False)
+                        GVBiasMode(VBiasMode)
                         BiasMode = Pulsers(CurChan).CurrentSenseMode
                     End If
                 Else
@@ -2031,7 +2031,7 @@ Public Class clsRVHScan
 
                 If Channel = 0 Then
                     If OldCurrentSense <> Pulsers(CurChan).CurrentSenseMode Then
-                        GVBiasMode(OldCurrentSense, False)
+                        GVBiasMode(OldCurrentSense)
                     End If
                     If mvarVmtj <> 0 Then
                         qst.QSTHardware.SetBias(CurChan, OldBias(CurChan))
@@ -2098,7 +2098,7 @@ Public Class clsRVHScan
         With VoltageBiases
             .InitNSave(clsBias.eDevices.Def)
             BiasVolt(CurChan) = .GetBias(CurChan)
-            If IsMultiPulsers() Then BiasVolt(ChanIDX) = .GetBias(ChanIDX)
+            If IsMultiPulsers Then BiasVolt(ChanIDX) = .GetBias(ChanIDX)
         End With
 
         'record the orril F1 if pg bias values in order to reapply alter the test
@@ -2145,10 +2145,10 @@ Public Class clsRVHScan
 
             ' Changes the bias mode only when the pulser is not in current-sense mode; Finally
             ' reverses it under the same test.
-            If Not currMeasI Then GVBiasMode(True, False)
+            If Not currMeasI Then GVBiasMode(True)
 
             VoltageBiases.SetBias(CurChan, mvarReadBias)
-            If IsMultiPulsers() Then VoltageBiases.SetBias(ChanIDX, mvarReadBias)
+            If IsMultiPulsers Then VoltageBiases.SetBias(ChanIDX, mvarReadBias)
 
             'get user sweep field list
 
@@ -2322,9 +2322,9 @@ Public Class clsRVHScan
 
             'restore the original bias values
 
-            If Not currMeasI Then GVBiasMode(False, False)
+            If Not currMeasI Then GVBiasMode(False)
             VoltageBiases.SetBias(CurChan, BiasVolt(CurChan))
-            If IsMultiPulsers() Then VoltageBiases.SetBias(ChanIDX, BiasVolt(ChanIDX))
+            If IsMultiPulsers Then VoltageBiases.SetBias(ChanIDX, BiasVolt(ChanIDX))
             If Not QPSSplit Is Nothing Then
                 QPSSplit.SetField(VCC)
             Else

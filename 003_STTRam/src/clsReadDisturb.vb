@@ -30,7 +30,7 @@ Public Class clsReadDisturb
     Dim mvarFeatureVector As Int16
     Dim mvarTimeout As Single
     Dim mvarTimeBins As Int16
-    Dim mvarHBias As Nullable(Of Single)
+    Dim mvarHBias As Nullable(Of Single) = 0.0F
     Dim mvarMeasVBias As Single
     Public Smoothing As Int16
     Dim mvarMeasureSign As Byte
@@ -155,7 +155,7 @@ Public Class clsReadDisturb
             End If
         End Set
     End Property
-    Public Property TMR As Nullable(Of Single)
+    Public Property TMR As Nullable(Of Single) = 0.5F
     Public Property Threshold As Single
         Get
             Return mvarThreshold

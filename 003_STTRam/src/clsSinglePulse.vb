@@ -9,7 +9,7 @@ Public Class clsSinglePulse
     Private DBptr As OleDb.OleDbConnection
     Const ERRModID = "clsSinglePulse: "
     Const MainTableName = "STT_SinglePulse"
-    Shared SharedTestID As String = "Single Pulse"
+    Public Shared SharedTestID As String = "Single Pulse"
 
     Public Stress As New clsStress With {.ID = "Stress"}
 
@@ -90,7 +90,7 @@ Public Class clsSinglePulse
             Return mvarAverages
         End Get
         Set(ByVal Value As Short)
-            If ValidateItem(Value, "Averages", 10, 255) Then mvarAverages = Value
+            If ValidateItem(Of Short)(Value, "Averages", 10, 255) Then mvarAverages = Value
         End Set
     End Property
     Public Property Pulses As Short
@@ -98,7 +98,7 @@ Public Class clsSinglePulse
             Return mvarPulses
         End Get
         Set(ByVal Value As Short)
-            If ValidateItem(Value, "Pulses", 1, 1000) Then mvarPulses = Value
+            If ValidateItem(Of Short)(Value, "Pulses", 1, 1000) Then mvarPulses = Value
         End Set
     End Property
     ''' <summary>

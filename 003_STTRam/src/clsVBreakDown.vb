@@ -387,10 +387,10 @@ Public Class clsVBreakDown
 
     Public Overrides Function CheckRecords(ByVal NewDBase As String) As List(Of Short)
 
-        Dim dBuild As New OleDb.OleDbConnectionStringBuilder
+        Dim dBuild As OleDb.OleDbConnectionStringBuilder
         Dim DBptr As OleDb.OleDbConnection
 
-        Dim cmd As New OleDb.OleDbCommand
+        Dim cmd As OleDb.OleDbCommand
         Dim rslt As OleDb.OleDbDataReader
         Dim tmpVal As Integer
         Dim ListSetups As New List(Of Short)
@@ -400,6 +400,7 @@ Public Class clsVBreakDown
         If NewDBase = "" Then Exit Function
 
         Try
+            dBuild = New OleDb.OleDbConnectionStringBuilder : cmd = New OleDb.OleDbCommand
             DBptr = New OleDb.OleDbConnection
             dBuild.Provider = "Microsoft.ACE.OLEDB.12.0"
             dBuild.DataSource = NewDBase

@@ -58,7 +58,7 @@ Public Class clsVSwitch
                 ' DoEvents runs in the wait loop only when PulseWidth*Pulses/1000 exceeds 100,
                 ' e.g. 200 us times 1000 pulses gives 200. Shorter trains just spin until the
                 ' pulser stops.
-                If mvarPulseWidth * mvarPulses / 1000.0 > 100 Then Application.DoEvents()
+                If mvarPulseWidth * mvarPulses / 1000.0 > 100 Then System.Windows.Forms.Application.DoEvents()
             End While
             SW1.Wait(mvarPulseWidth * 4 / 1000)
             Pulsers(chan).TestMode = 1
@@ -295,7 +295,7 @@ Public Class clsVSwitch
             Pulses = mvarPulses
         End Get
         Set(ByVal Value As Short)
-            If ValidateItem(Value, "Pulses", 1, 1000) Then mvarPulses = Value
+            If ValidateItem(Of Short)(Value, "Pulses", 1, 1000) Then mvarPulses = Value
         End Set
     End Property
 
@@ -477,7 +477,7 @@ Public Class clsVSwitch
                             If CSng(.Item(ic)) = 0.0! Then .Item(ic) = 1
                             If SW1.ElapsedTimems > 500 Then
                                 SW1.Reset()
-                                Application.DoEvents()
+                                System.Windows.Forms.Application.DoEvents()
                             End If
                             icount1 += 1S
                             ' The RL switch is the first reading at or below R0/(1 +
@@ -550,7 +550,7 @@ Public Class clsVSwitch
                             .Item(ic) = MeasureQSTRes(mvarAverages, ch0)
                             If SW1.ElapsedTimems > 500 Then
                                 SW1.Reset()
-                                Application.DoEvents()
+                                System.Windows.Forms.Application.DoEvents()
                             End If
                             icount1 += 1S
                             ' The RH switch is the first reading at or above R1*(1 +

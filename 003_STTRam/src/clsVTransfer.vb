@@ -94,7 +94,7 @@ Public Class clsVTransfer
         Set(value As Single)
             ' The upper limit is the current span |SweepTo - SweepFrom|, so set From and To before
             ' Inc. With -1000 and 1000, any step from 0.001 to 2000 is accepted.
-            If ValidateItem(value, "Sweep Inc", 0.001, Math.Abs(mvarSweepTo - mvarSweepFrom)) Then
+            If ValidateItem(Of Single)(value, "Sweep Inc", 0.001, Math.Abs(mvarSweepTo - mvarSweepFrom)) Then
                 mvarSweepInc = value
             End If
         End Set
@@ -115,7 +115,7 @@ Public Class clsVTransfer
             Return mvarAverage
         End Get
         Set(value As Short)
-            If ValidateItem(value, "Averages", 1, 100) Then
+            If ValidateItem(Of Short)(value, "Averages", 1, 100) Then
                 mvarAverage = value
             End If
         End Set
@@ -658,7 +658,7 @@ Public Class clsVTransfer
 
                 If IsMultiPulsers Then qst.QSTHardware.SetBias(myBiasR, 0)
             Else
-                PrepareChannel(myBiasF, Channel, myAuxSaveStruct)
+                PrepareChannel(myBiasF, CType(Channel, Quasi97.Application.Channels), myAuxSaveStruct)
             End If
 
             qst.QSTHardware.SensorsEnabled = False

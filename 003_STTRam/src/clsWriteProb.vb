@@ -1,7 +1,6 @@
 Option Explicit On
 Imports Quasi97
 Imports QPS
-Imports FUNCFitNET
 Public Class clsWriteProb
     Inherits clsQSTTestNET
 

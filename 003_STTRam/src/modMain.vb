@@ -361,6 +361,28 @@ Module modMain
         ' restore.
         If qst.Barx2G3Parameters.AuxBiasOnInReadMode(saveStruct.auxChan) = 0 Then qst.Barx2G3Parameters.AuxBiasOnInReadMode(saveStruct.auxChan) = 1
     End Sub
+    ''' <summary>
+    ''' For a reader test: True saves the ELG pair's pins, bias and mode into saveStruct (call
+    ''' saveStruct.Initialize first) and floats the pair, False puts them back. VBiasMode is the
+    ''' reader's bias mode; the ELG pair floats in either.
+    ''' </summary>
+    Public Sub ReaderTestFloatOthers(ByVal doFloat As Boolean, ByRef saveStruct As AuxSaveStruct, ByVal VBiasMode As Boolean)
+        If doFloat Then
+            saveStruct.Channel = Channels.RD
+            saveStruct.MuxAddr = qst.Barx2G3Parameters.MuxAddr
+            saveStruct.auxChan = cls2xBarG3.eDACCHAN.A_ELG1
+            saveStruct.SavedELGSelect = qst.Barx2G3Parameters.ELGPins(saveStruct.auxChan)
+            saveStruct.BiasON = qst.Barx2G3Parameters.AuxBiasEnable(saveStruct.auxChan) <> 0
+            saveStruct.BiasOnRead = qst.Barx2G3Parameters.AuxBiasOnInReadMode(saveStruct.auxChan)
+            saveStruct.SaveBias(0) = qst.Barx2G3Parameters.AuxBias(cls2xBarG3.eDACCHAN.A_ELG1)
+            saveStruct.SaveBias(1) = qst.Barx2G3Parameters.AuxBias(cls2xBarG3.eDACCHAN.B_ELG1)
+            saveStruct.SavedBiasRange = qst.Barx2G3Parameters.AuxBiasMode(saveStruct.auxChan)
+            ' No pins, both DACs of the pair at zero and the drive off: the pair floats.
+            qst.Barx2G3Parameters.SafeSwitch(saveStruct.auxChan, 0, saveStruct.SavedBiasRange, 0, 0, 0)
+        Else
+            RestoreChannelParams(saveStruct)
+        End If
+    End Sub
     Public Function ProperMuxAddr(ByVal testtype As Channels, Optional ByRef for2pt As Boolean = False) As Short
         Select Case testtype
             Case Channels.aux

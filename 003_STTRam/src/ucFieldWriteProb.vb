@@ -93,8 +93,8 @@ Partial Public Class ucFieldWriteProb
 
             .PeGrid.Configure.ManualScaleControlX = ManualScaleControl.Min
             .PeGrid.Configure.ManualScaleControlY = ManualScaleControl.None
-            .PeGrid.Configure.XAxisScaleControl = ScaleControl.Log
-            .PeGrid.Configure.YAxisScaleControl = ScaleControl.Log
+            .PeGrid.Configure.XAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Log
+            .PeGrid.Configure.YAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Log
 
             .PeUserInterface.Allow.Zooming = AllowZooming.HorzAndVert  'real-time zooming
 

@@ -45,8 +45,8 @@ Partial Public Class ucVSwitch
             With .PeGrid
                 .Configure.ManualScaleControlX = ManualScaleControl.None
                 .Configure.ManualScaleControlY = ManualScaleControl.None
-                .Configure.XAxisScaleControl = ScaleControl.Normal
-                .Configure.YAxisScaleControl = ScaleControl.Normal
+                .Configure.XAxisScaleControl = Enums.ScaleControl.Normal
+                .Configure.YAxisScaleControl = Enums.ScaleControl.Normal
 
             End With
 

@@ -29,8 +29,8 @@ Public Class ucWriteProb
         ' border.
         pg.PeGrid.Configure.ManualMaxY = 105
         pg.PeGrid.Configure.ManualMinY = -1
-        pg.PeGrid.Configure.XAxisScaleControl = ScaleControl.Normal
-        pg.PeGrid.Configure.YAxisScaleControl = ScaleControl.Normal
+        pg.PeGrid.Configure.XAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
+        pg.PeGrid.Configure.YAxisScaleControl = Gigasoft.ProEssentials.Enums.ScaleControl.Normal
         pg.PeUserInterface.Allow.Zooming = AllowZooming.HorzAndVert
         pg.PeGrid.Configure.AutoMinMaxPadding = 10
         pg.PeUserInterface.Cursor.PromptTracking = True

@@ -331,7 +331,7 @@ Public Class clsErrorRate : Inherits clsQSTTestNET
             ' The counters and the pattern are read before AbortSequence. TestMode 1 afterwards is
             ' the same mode DoPulse leaves the pulser in.
             Pulsers(CurChan).LoadTransitionCounters6ph(npos, nneg)
-            Pulsers(CurChan).GetPhasePattern(, phaseVBias, , sThr)
+            Pulsers(CurChan).GetPhasePattern(0, phaseVBias, 0, sThr)
             Pulsers(CurChan).AbortSequence()
             Pulsers(CurChan).TestMode = 1
             rs.AddResult(myNV.PosTransitions, npos, 1, True)

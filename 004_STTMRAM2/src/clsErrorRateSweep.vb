@@ -699,7 +699,7 @@ Public Class clsErrorRateSweep
                 Pulsers(CurChan).T5 = Math.Abs(mvart5 * 1000 / 5) 'This is the length of the reset pulse for an asymmetric Pulse pair
             ElseIf Me.SweepWhat = swOptEnum.PulseAmp Then
                 Pulsers(CurChan).T5 = Math.Abs(ConstPulseWidth * 1000 / 5)
-            ElseIf Me.SweepWhat = swOptEnum.PulseAmp Then
+            ElseIf Me.SweepWhat = swOptEnum.PulseWidth Then
                 Pulsers(CurChan).T5 = 1
             End If
             ' The comparator sample time is forced to 50 before the end of the centre phase on
@@ -1464,7 +1464,7 @@ Public Class clsErrorRateSweep
                 Return 0
             ElseIf (SetBy = 1) Then ' SetBy = pulse
 
-                DoResetPulse(qst.QSTHardware.MRChannel, UpValueToSet)
+                DoResetPulse(qst.QSTHardware.MRChannel, (UpValueToSet))
 
                 UpResult = MeasureQSTRes(255, qst.QSTHardware.MRChannel, Application.Channels.RD)
 

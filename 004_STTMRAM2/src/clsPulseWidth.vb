@@ -385,7 +385,7 @@ Public Class clsPulseWidth
         Dim Vswitch As clsVSwitch2 = Nothing
         Dim drow As DataRow
 
-        MULTIChanEnabled = True
+        MULTIChanEnabled = qst.Hardware.DualChanMode
 
 
         ' The field is read before anything changes so it can be restored after the sweep.
@@ -608,6 +608,7 @@ Public Class clsPulseWidth
             If Not Vswitch Is Nothing Then
                 Vswitch.PulseWidth = tit
             End If
+            qst.Hardware.DualChanMode = MULTIChanEnabled
 
         End Try
     End Sub

@@ -152,7 +152,7 @@ Public Class clsThreshSweep
             'Set bias.
             qst.QSTHardware.SetBias(Pulser, CSng(VBias))
             ' With more than one pulser, both get the same bias.
-            If IsMultiPulsers() Then qst.QSTHardware.SetBias(OtherPulser, CSng(VBias))
+            If IsMultiPulsers Then qst.QSTHardware.SetBias(OtherPulser, CSng(VBias))
 
             'Scan.
             Pulsers(Pulser).ScanThreshold(1, Thresh)
@@ -180,7 +180,7 @@ Public Class clsThreshSweep
 
             If SenseModeSaved = False Then GCurrentSenseMode(False)
             qst.QSTHardware.SetBias(Pulser, VBiasSaved(Pulser))
-            If IsMultiPulsers() Then qst.QSTHardware.SetBias(OtherPulser, VBiasSaved(OtherPulser))
+            If IsMultiPulsers Then qst.QSTHardware.SetBias(OtherPulser, VBiasSaved(OtherPulser))
 
         Catch ex As Exception
             ExceptionHandler("RunTest", ex, ErrModId)

@@ -170,7 +170,6 @@ Public Class clsVSwitch2
         Set(ByVal value As Nullable(Of Single))
             If Not value.HasValue Then
                 mvarVBias = value
-                mvarAutoVBiasSet = mvarVBias.Value
             ElseIf ValidateItem(value.Value, 10, 1000, "VBias") Then
                 mvarVBias = value
                 mvarAutoVBiasSet = mvarVBias.Value
@@ -514,7 +513,7 @@ Public Class clsVSwitch2
                 ' PulseWidth is in us, so this estimates the sequence time in ms. The UI is pumped
                 ' only if that exceeds 100 ms. Example: 100 cycles at 1 us gives 2 * 100 * 3 /
                 ' 1000 = 0.6, so there is no DoEvents.
-                If ((2 * mvarCycles) * (mvarPulseWidth + 2) / 1000 > 100) Then Application.DoEvents()
+                If ((2 * mvarCycles) * (mvarPulseWidth + 2) / 1000 > 100) Then System.Windows.Forms.Application.DoEvents()
             End While
 
             Pulsers(PulserIDX).AbortSequence()
@@ -700,7 +699,7 @@ Public Class clsVSwitch2
                 CS = 1
         End Select
 
-        Return Pulsers(CS).GetThreshold(Up, Down, Read, 0, noiseDACResolution, CShort(OverrideThreshold))
+        Return Pulsers(CS).GetThreshold(Up, Down, Read, 0, noiseDACResolution, OverrideThreshold)
 
     End Function
 
@@ -718,7 +717,7 @@ Public Class clsVSwitch2
                 CS = 1
         End Select
 
-        Return Pulsers(CS).GetThresholdCoarseScan(Up, Down, Read, 0, noiseDACResolution, CShort(OverrideThreshold), 65535, 10)
+        Return Pulsers(CS).GetThresholdCoarseScan(Up, Down, Read, 0, noiseDACResolution, OverrideThreshold, 65535, 10)
 
     End Function
 
@@ -948,7 +947,7 @@ Public Class clsVSwitch2
             sw1.Wait(mvarPulseWidth / 1000)
 
             While (CBool(Pulsers(chan).CheckRunStatus() And Not AbortTest))
-                If ((mvarPulseWidth * 1 / 1000) > 100) Then Application.DoEvents()
+                If ((mvarPulseWidth * 1 / 1000) > 100) Then System.Windows.Forms.Application.DoEvents()
             End While
 
             ' A settle time of four pulse widths passes before read mode is restored.

@@ -407,7 +407,7 @@ Public Class ucSweepErrorRate
         OwnerTest.ReplotCurves()
         ' This lets the grid process the rows that ReplotCurves produced before the current cell
         ' is moved.
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         ' Moving the selection to row 0 and back to the saved row makes the grid raise its
         ' selection change, even though the row ends up the same. The saved index must still exist
@@ -632,7 +632,7 @@ Public Class ucSweepErrorRate
         If grdInfo.CurrentRow Is Nothing Then Exit Sub
         Dim lCurrentRow As Integer = grdInfo.CurrentRow.Index
         OwnerTest.ReplotCurves()
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         ' Same detour through row 0 as in cbChooseTest, so the selected row is redrawn with or
         ' without the fit.

@@ -7,7 +7,6 @@ Partial Public Class ucVSwitch2
 
     Public Sub New()
         InitializeComponent()
-        AddHandler Me.Load, AddressOf frmVSwitchFast_Load
     End Sub
 
     'RunTimeInit assigns the test to do a particular type of testing

@@ -15,8 +15,11 @@ Public Class Application
     Public ReadOnly Property Barx2G3Parameters As New cls2xBarG3
     Public ReadOnly Property QuasiParameters As New QuasiParameters
     Public ReadOnly Property HOptionManager As HOptionManager
+    ''' <summary>The simulated tester behind QSTHardware and the pulser boards (SimTester.vb).</summary>
+    Public ReadOnly Property Tester As SimTester
 
     Public Sub New()
+        Tester = New SimTester(QSTHardware, Barx2G3Parameters)
         HOptionManager = New HOptionManager(Me)
     End Sub
 

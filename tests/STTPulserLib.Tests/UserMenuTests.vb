@@ -1,0 +1,85 @@
+Imports Xunit
+Imports STTPulserLib
+
+' The option's User menu (frmSTTRAMCTRL): calibrations that sweep the host's bias through pulser 0
+' into the cell (low, 1000 Ohm) and fit what the host's low gain reads of the board's current sense.
+Public Class UserMenuTests
+
+    Private Shared Function UserMenu(ByVal qst As Quasi97.Application) As frmSTTRAMCTRL
+        OptionOf(qst, 0).ShowUserMenu()
+        Return Opened(Of frmSTTRAMCTRL)()
+    End Function
+
+    <Fact>
+    Public Sub QstOffsetCalibrationFitsTheBoardsSenseResistorAndOffset()
+        Dim qst = NewTester()
+        Dim menu As frmSTTRAMCTRL = UserMenu(qst)
+        Try
+            qst.QuasiParameters.Start = True
+            menu.txtQSTVOffs.Text = "-200;200;10;20" ' mV, where the cell holds its state
+            AnsweringInputBox("STT-MRAM", qst.Tester.Cell.Rlow.ToString(), Sub() Press(menu.cmdCalibrateQSTOffs))
+            Dim pulser As clsPulser = OptionOf(qst, 0).Hardware
+            Assert.Equal(qst.Tester.Boards(0).RRef(0), pulser.RRef, 1)
+            Assert.Equal(qst.Tester.Boards(0).SenseOffset(0), pulser.QstBOffset, 2)
+            Assert.Equal("Calibration Successful.", menu.lstCalibrateQSTVOffset.Items(0))
+        Finally
+            menu.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub QstOffsetCalibrationWantsTheBiasStarted()
+        Dim qst = NewTester()
+        Dim menu As frmSTTRAMCTRL = UserMenu(qst)
+        Try
+            Press(menu.cmdCalibrateQSTOffs)
+            Assert.StartsWith("The bias must be turned on", menu.lstCalibrateQSTVOffset.Items(0))
+            Assert.Equal(1000.0, OptionOf(qst, 0).Hardware.RRef)
+        Finally
+            menu.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AutoCalIsenseOffsetsFindsTheSenseOffset()
+        Dim qst = NewTester()
+        Dim menu As frmSTTRAMCTRL = UserMenu(qst)
+        Try
+            Dim pulser As clsPulser = OptionOf(qst, 0).Hardware
+            pulser.QstBOffset = 0
+            Press(menu.cmdAutoCalVOffs) ' at -40, 40 and 0 mV
+            Assert.Equal("Success", menu.lstCalibrateQSTVOffset.Items(2))
+            Assert.Equal(qst.Tester.Boards(0).SenseOffset(0), pulser.QstBOffset, 3)
+        Finally
+            menu.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub VDepCalibrationWithTheLoadDisconnectedFindsTheOpampCoefficient()
+        Dim qst = NewTester()
+        Dim menu As frmSTTRAMCTRL = UserMenu(qst)
+        Try
+            qst.Tester.LoadConnected = False ' as the calibration asks
+            Press(menu.cmdCalVDep)
+            Dim pulser As clsPulser = OptionOf(qst, 0).Hardware
+            Assert.Equal("VDep = 0.002000", menu.lstCalibrateQSTVOffset.Items(0))
+            Assert.Equal(qst.Tester.Boards(0).VDep(0), pulser.OpampVDepCoef, 6)
+            Assert.Equal(qst.Tester.Boards(0).SenseOffset(0), pulser.QstBOffset, 3)
+        Finally
+            menu.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub VAdjCalibrationOnTheCellFindsNoAdjustmentToMake()
+        Dim qst = NewTester()
+        Dim menu As frmSTTRAMCTRL = UserMenu(qst)
+        Try
+            AnsweringInputBox("OpAmp VAdjust Calibration", qst.Tester.Cell.Rlow.ToString(), Sub() Press(menu.cmdCalVAdj))
+            Assert.Equal({"VAdj = 2048", "VAdj = 0.000000", "VAdj calibration success"}, menu.lstCalibrateQSTVOffset.Items.Cast(Of String)())
+        Finally
+            menu.Close()
+        End Try
+    End Sub
+End Class

@@ -316,16 +316,16 @@ Public Class clsEnduranceTest
         TestChartOptions.GoodYIncrement = 100
         DiscreteSw = False
         Try
-            colParameters.Add(New clsTestParam("SweepFrom", "Sweep From", Me, SweepFrom.GetType, True))
-            colParameters.Add(New clsTestParam("SweepTo", "Sweep To", Me, SweepTo.GetType, True))
-            colParameters.Add(New clsTestParam("SweepInc", "Sweep Inc", Me, SweepInc.GetType, True))
-            colParameters.Add(New clsTestParam("RhPulseAmp", "Rh Pulse Amp (mV)", Me, RhPulseAmp.GetType, True, True))
-            colParameters.Add(New clsTestParam("RlPulseAmp", "Rl Pulse Amp (mV)", Me, RlPulseAmp.GetType, True, True))
-            colParameters.Add(New clsTestParam("HBias", "HBias (Oe)", Me, HBias.GetType, True, True))
-            colParameters.Add(New clsTestParam("MaxIterations", "Max Iterations", Me, MaxIterations.GetType, True, True))
-            colParameters.Add(New clsTestParam("PulseWidth", "Pulse Width (us)", Me, PulseWidth.GetType, True, True))
-            colParameters.Add(New clsTestParam("DiscreteSw", "Discrete", Me, DiscreteSw.GetType))
-            colParameters.Add(New clsTestParam("DiscreteVals", "Discrete String", Me, DiscreteVals.GetType))
+            colParameters.Add(New clsTestParam("Sweep From", "SweepFrom", Me, SweepFrom.GetType, True))
+            colParameters.Add(New clsTestParam("Sweep To", "SweepTo", Me, SweepTo.GetType, True))
+            colParameters.Add(New clsTestParam("Sweep Inc", "SweepInc", Me, SweepInc.GetType, True))
+            colParameters.Add(New clsTestParam("Rh Pulse Amp (mV)", "RhPulseAmp", Me, RhPulseAmp.GetType, True, True))
+            colParameters.Add(New clsTestParam("Rl Pulse Amp (mV)", "RlPulseAmp", Me, RlPulseAmp.GetType, True, True))
+            colParameters.Add(New clsTestParam("HBias (Oe)", "HBias", Me, HBias.GetType, True, True))
+            colParameters.Add(New clsTestParam("Max Iterations", "MaxIterations", Me, MaxIterations.GetType, True, True))
+            colParameters.Add(New clsTestParam("Pulse Width (us)", "PulseWidth", Me, PulseWidth.GetType, True, True))
+            colParameters.Add(New clsTestParam("Discrete", "DiscreteSw", Me, DiscreteSw.GetType))
+            colParameters.Add(New clsTestParam("Discrete String", "DiscreteVals", Me, DiscreteVals.GetType))
         Catch ex As Exception
             ExceptionHandler("New", ex, ERRModID)
         End Try
@@ -586,6 +586,101 @@ Public Class clsEnduranceTest
             ExceptionHandler("RunAllTests", ex, ERRModID)
         End Try
 
+    End Sub
+    ''' <summary>
+    ''' Reads the fail-on tests once before any cycling, then for each step of the sweep: cycles the
+    ''' MTJ, then the fail-on tests. Each step is one data row (cycles so far, then each fail-on
+    ''' value); deltas are taken from the first reading. The run stops at the first step a stopping
+    ''' fail-on entry fails; "Result" names the limit it failed on.
+    ''' </summary>
+    Public Overrides Sub RunTest()
+        Dim rslt As New ResultNet
+        Dim RunSequence() As Single = Nothing
+        Dim TotalTime As Single
+        Dim MeasVals As New List(Of MeasItem)
+        Dim chan As Int16 = qst.QSTHardware.MRChannel
+        Dim tw As New CStopWatchMM
+        Dim FailedOn As String = ""
+        Dim cycled As Single = 0
+        Dim idx, stp, plotIdx As Integer
+        Try
+            If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
+            AbortTest = qst.QuasiParameters.AbortTest
+            If GenerateRunTestArray(RunSequence, TotalTime) <> 0 Then Exit Sub
+            tw.Reset()
+            ClearResults()
+            MyRegisterResults()
+            colResults.Insert(0, rslt)
+            rslt.AddParameters(colParameters)
+            rslt.Data.Columns.Add("Cycles", GetType(Single))
+            For idx = 0 To FailOnParams.Count - 1
+                rslt.Data.Columns.Add(FailOnParams(idx).eResult & " [" & idx + 1 & "]", GetType(Single))
+                MeasVals.Add(New MeasItem)
+            Next
+            ReDim BaseVals(FailOnParams.Count)
+            rslt.AddResult("Result", "", 1)
+            AddResults(rslt)
+            RaiseEvent StartingThetest()
+
+            ' Step -1 is the reading before any cycling.
+            For stp = -1 To UBound(RunSequence)
+                If stp >= 0 Then
+                    QSTProgress(Me) = 1.0F * stp / (UBound(RunSequence) + 1)
+                    cycled = cycled + RunStress(chan, RunSequence(stp))
+                End If
+                If AbortTest Then Exit For
+                RunAllTests(cycled, stp < 0)
+                LastResistanceReading = MeasureQSTRes(1, chan)
+
+                Dim drow As DataRow = rslt.Data.Rows.Add(cycled)
+                plotIdx = 0
+                For idx = 0 To FailOnParams.Count - 1
+                    With FailOnParams(idx)
+                        Dim test As TestShell = qst.QuasiParameters.TestListLegacy(.eTest)
+                        If test.TestPtr Is Me Then
+                            MeasVals(idx).Value = LastResistanceReading
+                        Else
+                            ' The chosen statistic of the result (Results columns 1-7: AVG ... COD).
+                            For Each rrow As DataRow In test.TestPtr.colResults(If(test.NETOBJ, 0, 1)).Results.Rows
+                                If CStr(rrow(0)) = .eResult Then MeasVals(idx).Value = Val(rrow(CInt(.eStat)))
+                            Next
+                        End If
+                        If stp < 0 Then BaseVals(idx) = MeasVals(idx).Value
+                        Select Case .DeltaDir
+                            Case FailOnParam.eDeltaDir.POS
+                                MeasVals(idx).DeltaVal = MeasVals(idx).Value - BaseVals(idx)
+                            Case FailOnParam.eDeltaDir.NEG
+                                MeasVals(idx).DeltaVal = BaseVals(idx) - MeasVals(idx).Value
+                            Case Else
+                                MeasVals(idx).DeltaVal = Math.Abs(MeasVals(idx).Value - BaseVals(idx))
+                        End Select
+                        drow(idx + 1) = MeasVals(idx).Value
+                        If .ePlot Then
+                            RaiseNewDataAvailable(colResults.Count, idx + 1, rslt.Data.Rows.Count - 1, plotIdx)
+                            plotIdx += 1
+                        End If
+                    End With
+                Next
+                Dim wasFailed As New List(Of Boolean)(MeasVals.Select(Function(m) m.DeltaFailed))
+                FailedOn = TestMyResultsNew(MeasVals)
+                For idx = 0 To FailOnParams.Count - 1
+                    rslt.AddResult(FailOnParams(idx).eResult & " [" & idx + 1 & "]", MeasVals(idx).Value, 1, False)
+                    rslt.AddResult(FailOnParams(idx).eResult & " [" & idx + 1 & "]" & " Delta", MeasVals(idx).DeltaVal, 1, False)
+                    If MeasVals(idx).DeltaFailed And Not wasFailed(idx) Then rslt.AddResult(FailOnParams(idx).eResult & " [" & idx + 1 & "]" & " Delta at", cycled, 1, False)
+                Next
+                If FailedOn <> "" Then Exit For
+            Next
+            rslt.AddResult("Result", FailedOn, 1)
+
+            qst.Normalization.AddResultforRecordNET(TestID, Setup, "", rslt)
+            qst.GradingParameters.GradeTestNet(Me, 0)
+            RaiseNewResultsAvailable(0)
+            rslt.AddInfo(Me, tw.ElapsedTime / 1000, qst.QuasiParameters.CurInfo)
+            RaiseNewInfoAvailable()
+            If Not AbortTest And Not qst.QuasiParameters.ProductionMode Then qst.QuasiParameters.LogResults(Me, 1, 1, 1, True)
+        Catch ex As Exception
+            ExceptionHandler("RunTest", ex, ERRModID)
+        End Try
     End Sub
     Public Overrides Sub ClearResults(Optional doRefreshPlot As Boolean = False)
         colResults.Clear()

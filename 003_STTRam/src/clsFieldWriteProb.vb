@@ -357,7 +357,7 @@ Public Class clsFieldWriteProb
 
             FitModel(ldata)
 
-            RaiseNewDataAvailable(colResults.Count(), 5, CInt(iTemp), 1)
+            RaiseNewDataAvailable(colResults.Count(), 5, -1, 1)
             qst.Normalization.AddResultforRecordNET(TestID, Setup, "", ldata)
             RaiseNewResultsAvailable(New Integer(0) {})
 
@@ -871,13 +871,13 @@ Public Class clsFieldWriteProb
                 Case FldWrtProbFitSelection.Linear
 
                     ' Values are read back by the same NV names that GetFitResults wrote them
-                    ' under. Sharrock uses "Fit a" together with Ho.
+                    ' under. Sharrock uses alpha together with Ho.
                     Fita = rslt.GetResult(myNV.Fita)
                     Fitb = rslt.GetResult(myNV.Fitb)
 
 
                 Case FldWrtProbFitSelection.Sharrock
-                    Fita = rslt.GetResult(myNV.Fita)
+                    Fita = rslt.GetResult(myNV.alpha)
                     Fitb = rslt.GetResult(myNV.ho)
 
 

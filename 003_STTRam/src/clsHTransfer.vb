@@ -632,7 +632,7 @@ Public Class clsHTransfer
             If ValidateItem(value, TestID & ": Sweep To", New Single() {qst.QSTHardware.MinField, qst.QSTHardware.MaxField}) Then
                 ' The value is range-checked, then truncated to a multiple of SweepInc in
                 ' thousandths. Example: 123.4567 with Inc 0.5 gives 123457 \ 500 = 246, so 123.
-                mvarSweepTo = CLng(1000 * value) \ CLng(1000 * mvarSweepInc) * mvarSweepInc
+                mvarSweepTo = (CLng(1000 * value) \ CLng(1000 * mvarSweepInc)) * mvarSweepInc
                 GenerateTriangleWave(mvarSweepFrom, mvarSweepTo, mvarSweepInc, False, qst.QuasiParameters.GetFieldPolarity(qst.QuasiParameters.CurrentHead), VoltBuf)
             End If
         End Set
@@ -673,7 +673,7 @@ Public Class clsHTransfer
                 ' The value is truncated to a multiple of SweepInc in hundredths, toward zero.
                 ' Example: -300.37 with Inc 1 gives -30037 \ 100 = -300. With Symmetrical set,
                 ' SweepTo is then forced to the negated value.
-                mvarSweepFrom = CLng(100 * value) \ CLng(100 * mvarSweepInc) * mvarSweepInc
+                mvarSweepFrom = (CLng(100 * value) \ CLng(100 * mvarSweepInc)) * mvarSweepInc
                 GenerateTriangleWave(mvarSweepFrom, mvarSweepTo, mvarSweepInc, False, qst.QuasiParameters.GetFieldPolarity(qst.QuasiParameters.CurrentHead), VoltBuf)
                 If mvarSymmetrical Then mvarSweepTo = mvarSweepFrom * -1
             End If
@@ -778,11 +778,13 @@ Public Class clsHTransfer
                 Else
                     sep = vbTab
                 End If
-                rslt.Data.Rows.Add()
+                ' Each cycle reads the file again: rows are added only on the first pass, and the
+                ' line's pair n goes to Fn, Rn (columns 2n-1, 2n).
+                If ReadIdx >= rslt.Data.Rows.Count Then rslt.Data.Rows.Add()
                 rslt.Data.Rows(ReadIdx).Item(0) = Val(ParseNext(TxtLine, sep))
                 For CycleIdx = 1 To cycle
-                    rslt.Data.Rows(ReadIdx).Item(cycle) = Val(ParseNext(TxtLine, sep))
-                    rslt.Data.Rows(ReadIdx).Item(cycle + 1) = Val(ParseNext(TxtLine, sep))
+                    rslt.Data.Rows(ReadIdx).Item(2 * CycleIdx - 1) = Val(ParseNext(TxtLine, sep))
+                    rslt.Data.Rows(ReadIdx).Item(2 * CycleIdx) = Val(ParseNext(TxtLine, sep))
                 Next
                 ReadIdx += 1
             Loop
@@ -889,6 +891,7 @@ Public Class clsHTransfer
             If Pulsers(accessChan).CurrentSenseMode Then
                 ibf(accessChan) = ActBias / (ActRes + PulserRout(accessChan))
                 ibf(1 - accessChan) = ActBias / (ActRes + PulserRout(1 - accessChan))
+                iBias = ActBias
             Else
                 'conversion from voltage to current
                 iBias = ActBias * ActRes
@@ -930,7 +933,7 @@ Public Class clsHTransfer
                 End If
             End With
             DBOffsetBefore = DCIBefore(accessChan Mod 2)
-            CopyToRsltData(rslt, totcnt, accessChan, ActBias, iBias, cycle, DBOffsetBefore, PulserRout)
+            CopyToRsltData(rslt, totcnt, accessChan, ibf(accessChan), iBias, cycle, DBOffsetBefore, PulserRout)
 
         Catch ex As Exception
             ExceptionHandler("DoRunFastTransfer", ex, ERRModID)

@@ -7,7 +7,7 @@ Public Class clsPulseWidth
     Private Const ERRModID = "clsSwitchWidth: "
     Public Shared SharedTestID As String = "Pulse Width"
     Private Const MyTableName = "STT_PulseWidth"
-    Private Const MySubTest = "V-Switch"
+    Public Const MySubTest = "V-Switch"
 
     Enum EFitSelection As Byte
         NONE = 0
@@ -20,6 +20,7 @@ Public Class clsPulseWidth
     }
 
     Public Event RefreshTestsCMB()
+    Public Event InitTestForms()
 
     Private mvarAverage As Int16 = 10
     Private mvarDiscreteVals As String = ""
@@ -231,6 +232,155 @@ Public Class clsPulseWidth
             Next
         Catch Ex As Exception
             ExceptionHandler("DoPlot", Ex, ERRModID)
+        End Try
+    End Sub
+
+    Public Overrides Sub RunTest()
+        Dim SWidth, RlAmp(), RlColdOld As Single
+        Dim i As Int16
+        Dim rslt As New ResultNet
+        Dim PS As clsParameterSet
+        Dim MULTIChanEnabled As Boolean
+        Dim tw As New CStopWatchMM
+        Dim tstID, ParseItem As String
+        Dim noCS As Boolean = True
+        Dim tit As Single
+        Dim Vswitch As clsVSwitch = Nothing
+        Dim drow As DataRow
+
+        MULTIChanEnabled = qst.Hardware.DualChanMode
+        ' The field is read first and set back in Finally.
+        If Not QPSSplit Is Nothing Then
+            RlColdOld = QPSSplit.GetField()
+        Else
+            RlColdOld = qst.QSTHardware.GetField(0)
+        End If
+        noCS = Pulsers(0).CurrentSenseMode
+        Try
+            If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
+            tw.Reset()
+            ' Setup 0 means no V-Switch test is linked.
+            If TestSetupNum = 0 Then
+                gUserMSGBox("Select " & MySubTest & " test first", MsgBoxStyle.OkOnly)
+                Exit Sub
+            End If
+            If qst.QuasiParameters.Test(MySubTest, TestSetupNum) Is Nothing Then
+                gUserMSGBox("This " & MySubTest & " instance no longer exists", MsgBoxStyle.OkOnly)
+                Exit Sub
+            End If
+            If qst.OptionsParameters.AutoClearResults = True Then ClearResults()
+            qst.Normalization.InitTest(TestID, -1)
+            qst.Normalization.GetAdaptParam(TestID, Setup, "", 0)
+
+            Vswitch = qst.QuasiParameters.Test(MySubTest, TestSetupNum)
+            GUITestKeys.Clear()
+            GUITestKeys.Add(Vswitch.Key)
+            RaiseEvent InitTestForms()
+
+            colResults.Insert(0, rslt)
+            If noCS = False Then GVBiasMode(True)
+
+            ' H-bias comes from the linked V-Switch, else from the STTMRAM parameter set.
+            Dim adjust As Single = 0
+            PS = qst.QuasiParameters.TestObj("STTMRAM", -1).TestPtr
+            If Not (Vswitch.HBias Is Nothing) Then
+                adjust = Vswitch.HBias
+            ElseIf Not (PS Is Nothing) AndAlso Not (PS.GetCurrentValue("H Bias (Oe)") Is Nothing) Then
+                adjust = PS.GetCurrentValue("H Bias (Oe)")
+            Else
+                gUserMSGBox("H-Bias has not been set. Please correct by either setting hbias to 0 in VSwitch test or through STTMRAM parameter set.", MsgBoxStyle.OkOnly)
+            End If
+            If Not QPSSplit Is Nothing Then
+                QPSSplit.SetField(adjust)
+            Else
+                qst.QSTHardware.SetField(0, adjust)
+            End If
+
+            ' Column order fixed for CalcColdResistance, AddFit and GetSeriesColor.
+            With rslt.Data.Columns
+                .Clear()
+                .Add("Width (us)", GetType(Single))
+                .Add("V RL (mV)", GetType(Single))
+                .Add("V RH (mV)", GetType(Single))
+                .Add("Fit RL (mV)", GetType(Single))
+                .Add("Fit RH (mV)", GetType(Single))
+            End With
+            AbortTest = qst.QuasiParameters.AbortTest
+            qst.Hardware.DualChanMode = False
+            rslt.AddParameters(colParameters)
+
+            i = 0
+            ReDim RlAmp(1000)
+            If DiscreteSw = True Then
+                ' Discrete widths: a ";" separated list in us.
+                ParseItem = mvarDiscreteVals
+                Do Until i > UBound(RlAmp) Or Len(ParseItem) <= 0
+                    RlAmp(i) = Single.Parse(ParseNext(ParseItem, ";"))
+                    i = i + 1
+                Loop
+            Else
+                ' Geometric sweep: SweepInc is the ratio between widths.
+                Do Until i > UBound(RlAmp) Or mvarSweepFrom * (mvarSweepInc ^ i) > mvarSweepTo
+                    RlAmp(i) = CSng(mvarSweepFrom * (mvarSweepInc ^ i))
+                    i = i + 1
+                Loop
+            End If
+            If i = 0 Then
+                gUserMSGBox("You must specify the discrete parameters", MsgBoxStyle.OkOnly)
+                Exit Sub
+            End If
+            ReDim Preserve RlAmp(0 To i - 1)
+
+            Vswitch.ClearResults(False)
+            tit = Vswitch.PulseWidth
+            tstID = qst.QuasiParameters.TestObj(MySubTest, TestSetupNum).Key
+            For i = 0 To UBound(RlAmp)
+                SWidth = RlAmp(i)
+                drow = rslt.Data.Rows.Add(SWidth)
+                Vswitch.PulseWidth = SWidth
+                qst.QuasiParameters.TestListLegacy(tstID).RunTest()
+                If Vswitch.colResults.Count < 1 Then
+                    QSTStat = "No results found in " & MySubTest
+                    Exit Sub
+                End If
+                ' Non-numeric results read 0 and are left out of the fits.
+                drow(1) = Val(Vswitch.colResults(0).GetResult(clsVSwitch.myNV.RL))
+                drow(2) = Val(Vswitch.colResults(0).GetResult(clsVSwitch.myNV.RH))
+                QSTProgress(Me) = 1.0F * i / Math.Max(UBound(RlAmp), 1)
+                RaiseNewDataAvailable(colResults.Count, 1, i, 0)
+                RaiseNewDataAvailable(colResults.Count, 2, i, 1)
+                If AbortTest Then Exit For
+            Next
+
+            rslt.AddResult(myNV.RL, 0, 1)
+            rslt.AddResult(myNV.RH, 0, 1)
+            rslt.CalcStats("Data", 1)
+            CalcColdResistance(rslt, 1)
+            AddFit(rslt)
+            RaiseNewDataAvailable(colResults.Count, 3, -1, 2)
+            RaiseNewDataAvailable(colResults.Count, 4, -1, 3)
+
+            ' The fitted lines at TestAt (us).
+            rslt.AddResult(myNV.RLAmp, CSng(rslt.GetResult(myNV.RLFita)) * Math.Log(TestAt * 1000.0) + CSng(rslt.GetResult(myNV.RLFitb)), 1)
+            rslt.AddResult(myNV.RHAmp, CSng(rslt.GetResult(myNV.RHFita)) * Math.Log(TestAt * 1000.0) + CSng(rslt.GetResult(myNV.RHFitb)), 1)
+
+            qst.Normalization.AddResultforRecordNET(TestID, Setup, "", rslt)
+            qst.GradingParameters.GradeTestNet(Me, 0)
+            RaiseNewResultsAvailable(0)
+            rslt.AddInfo(Me, tw.ElapsedTime / 1000, qst.QuasiParameters.CurInfo)
+            RaiseNewInfoAvailable()
+            If AbortTest = False And qst.QuasiParameters.ProductionMode = False Then qst.QuasiParameters.LogResults(Me, 1, 1, 1, True)
+        Catch Ex As Exception
+            ExceptionHandler("RunTest", Ex, ERRModID)
+        Finally
+            If Not QPSSplit Is Nothing Then
+                QPSSplit.SetField(RlColdOld)
+            Else
+                qst.QSTHardware.SetField(0, RlColdOld)
+            End If
+            If noCS = False Then GVBiasMode(False)
+            If Not Vswitch Is Nothing Then Vswitch.PulseWidth = tit
+            qst.Hardware.DualChanMode = MULTIChanEnabled
         End Try
     End Sub
 

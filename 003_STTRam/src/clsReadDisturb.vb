@@ -296,13 +296,13 @@ Public Class clsReadDisturb
             Pulsers(chan).StartSequence()
 
 
-            miniSW.Wait(mvarPulseAmp / 1000)
+            miniSW.Wait(mvarPulseWidth / 1000)
 
             Do While Pulsers(chan).CheckRunStatus And Not AbortTest
                 If mvarPulseWidth * 2 / 1000.0 > 100.0 Then System.Windows.Forms.Application.DoEvents()
             Loop
 
-            miniSW.Wait(4 * mvarPulseAmp / 1000)
+            miniSW.Wait(4 * mvarPulseWidth / 1000)
             Pulsers(chan).TestMode = 1
             GTimer.Wait(mvarPulseWidth / 1000)
 
@@ -573,13 +573,13 @@ Public Class clsReadDisturb
                 Else
                     ' After the first sweep point, SecondRun reuses the pulse pattern already
                     ' programmed on the pulser instead of reprogramming it.
-                    DoPulse(0, -1 * mrsign * mvarPulseAmp, i > 0)
+                    DoPulse(mrchannel, -1 * mrsign * mvarPulseAmp, i > 0)
                 End If
                 If i = 0 Then
-                    ' The switching target is set only once, from a read at the read-bias level
-                    ' just after the first reset. Every later sweep point reuses it. TMR must hold
-                    ' a value at this point.
-                    qst.QSTHardware.SetBias(mrchannel, pulse(mrchannel)) ' @ zero bias for threshold
+                    ' The switching target is set only once, from a read at Meas V-Bias just after
+                    ' the first reset. Every later sweep point reuses it. TMR must hold a value at
+                    ' this point.
+                    qst.QSTHardware.SetBias(mrchannel, mvarMeasVBias) ' @ measuring bias for threshold
                     mrmeas = MeasureQSTRes(mvarAverages, mrchannel, Application.Channels.RD)
                     If mrsign > 0 Then
                         mr2 = mrmeas
@@ -634,7 +634,7 @@ Public Class clsReadDisturb
                             GTimer.Wait(10)
                             qst.QSTHardware.SetField(CShort(0), mvarHBias.Value)
                         Else
-                            DoPulse(0, -1 * mrsign * mvarPulseAmp, i > 0)
+                            DoPulse(mrchannel, -1 * mrsign * mvarPulseAmp, i > 0)
                         End If
                     End If
                     ' Progress runs over all cycles of all sweep points. The column count less the

@@ -412,8 +412,8 @@ Public Class clsSinglePulse
             If mvarPulseAmplitude <> 0 Then
                 If CalcErrorRate Then
                     ' The sign of the amplitude picks which state the measured resistance is taken
-                    ' as.
-                    DoRunTestEndurance(CurChan, Math.Sign(mvarPulseAmplitude))
+                    ' as. The pulses that did not switch are the errors.
+                    rc.AddResult(myNV.ERate, 100 * (1 - DoRunTestEndurance(CurChan, Math.Sign(mvarPulseAmplitude))), 1, False)
                 Else
                     DoPulse(CurChan, mvarPulseAmplitude)
                 End If

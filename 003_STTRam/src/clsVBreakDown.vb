@@ -868,6 +868,115 @@ Public Class clsVBreakDown
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Reads the fail-on tests once before any stress, then for each stress level: stress, post
+    ''' stress delay, the fail-on tests. Each step is one data row (stress, then each fail-on value);
+    ''' deltas are taken from the first reading. The run stops at the first step a stopping fail-on
+    ''' entry fails; "Result" names the limit it failed on.
+    ''' </summary>
+    Public Overrides Sub RunTest()
+        Dim rslt As New Quasi97.ResultNet
+        Dim RunSequence() As Single = Nothing
+        Dim MeasVals As New List(Of MeasItem)
+        Dim saveStruct As New AuxSaveStruct
+        Dim CurChan As Short = qst.QSTHardware.MRChannel
+        Dim tw As New Quasi97.CStopWatchMM
+        Dim FailedOn As String = ""
+        Dim volt As Single
+        Dim idx, stp, plotIdx As Integer
+        saveStruct.Initialize()
+        Try
+            If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
+            AbortTest = qst.QuasiParameters.AbortTest
+            If GenerateRunTestArray(RunSequence) <> 0 Then Exit Sub
+            tw.Reset()
+            ' The form plots a run only while it is the one result set.
+            ClearResults()
+            MyRegisterResults()
+            colResults.Insert(0, rslt)
+            rslt.AddParameters(colParameters)
+            rslt.Data.Columns.Add("Stress (mV)", GetType(Single))
+            For idx = 0 To FailOnParams.Count - 1
+                rslt.Data.Columns.Add(FailOnParams(idx).eResult & " [" & idx + 1 & "]", GetType(Single))
+                MeasVals.Add(New MeasItem)
+            Next
+            ReDim BaseVals(FailOnParams.Count)
+            rslt.AddResult("Result", "", 1)
+            AddResults(rslt)
+            RaiseEvent StartingTheTest()
+
+            If Me.Channel <> Channels.RD Then PrepareChannel(CurChan, Me.Channel, saveStruct)
+            If Stress.HasEnabledStressItems Then Stress.RunStress2(Quasi97.clsStress.StressMode.PreTest)
+            qst.QSTHardware.SetField(qst.QSTHardware.FieldChannel, mvarResetField)
+
+            ' Step -1 is the reading before any stress.
+            For stp = -1 To UBound(RunSequence)
+                volt = 0
+                If stp >= 0 Then
+                    QSTProgress(Me) = 1.0F * stp / (UBound(RunSequence) + 1)
+                    volt = RunSequence(stp)
+                    RunStress(volt, CurChan, saveStruct)
+                    RunPostStressDelay()
+                End If
+                If AbortTest Then Exit For
+                RunAllTests(volt, stp < 0)
+                LastResistanceReading = MeasureQSTRes(1, CurChan, Me.Channel)
+
+                Dim drow As DataRow = rslt.Data.Rows.Add(volt)
+                plotIdx = 0
+                For idx = 0 To FailOnParams.Count - 1
+                    With FailOnParams(idx)
+                        Dim CT As Quasi97.TestShell = qst.QuasiParameters.TestListLegacy(.eTest)
+                        If CT.TestPtr Is Me Then
+                            MeasVals(idx).Value = LastResistanceReading
+                        Else
+                            ' The chosen statistic of the result (Results columns 1-7: AVG ... COD).
+                            For Each rrow As DataRow In CT.TestPtr.colResults(If(CT.NETOBJ, 0, 1)).Results.Rows
+                                If CStr(rrow(0)) = .eResult Then MeasVals(idx).Value = Val(rrow(CInt(.eStat)))
+                            Next
+                        End If
+                        If stp < 0 Then BaseVals(idx) = MeasVals(idx).Value
+                        Select Case .DeltaDir
+                            Case FailOnParam.eDeltaDir.POS
+                                MeasVals(idx).DeltaVal = MeasVals(idx).Value - BaseVals(idx)
+                            Case FailOnParam.eDeltaDir.NEG
+                                MeasVals(idx).DeltaVal = BaseVals(idx) - MeasVals(idx).Value
+                            Case Else
+                                MeasVals(idx).DeltaVal = Abs(MeasVals(idx).Value - BaseVals(idx))
+                        End Select
+                        drow(idx + 1) = MeasVals(idx).Value
+                        If .ePlot Then
+                            RaiseNewDataAvailable(colResults.Count, idx + 1, rslt.Data.Rows.Count - 1, plotIdx)
+                            plotIdx += 1
+                        End If
+                    End With
+                Next
+                Dim wasFailed As New List(Of Boolean)(MeasVals.Select(Function(m) m.DeltaFailed))
+                FailedOn = TestMyResultsNew(MeasVals)
+                For idx = 0 To FailOnParams.Count - 1
+                    rslt.AddResult(FailOnParams(idx).eResult & " [" & idx + 1 & "]", MeasVals(idx).Value, 1)
+                    rslt.AddResult(FailOnParams(idx).eResult & " [" & idx + 1 & "] Delta", MeasVals(idx).DeltaVal, 1)
+                    If MeasVals(idx).DeltaFailed And Not wasFailed(idx) Then rslt.AddResult(FailOnParams(idx).eResult & " [" & idx + 1 & "] Delta at", volt, 1)
+                Next
+                If FailedOn <> "" Then Exit For
+            Next
+            rslt.AddResult("Result", FailedOn, 1)
+            If Stress.HasEnabledStressItems Then Stress.RunStress2(Quasi97.clsStress.StressMode.PostTest)
+
+            qst.Normalization.AddResultforRecordNET(TestID, Setup, "", rslt)
+            qst.GradingParameters.GradeTestNet(Me, 0)
+            RaiseNewResultsAvailable(0)
+            rslt.AddInfo(Me, tw.ElapsedTime / 1000, qst.QuasiParameters.CurInfo)
+            RaiseNewInfoAvailable()
+            If Not AbortTest And Not qst.QuasiParameters.ProductionMode Then qst.QuasiParameters.LogResults(Me, 1, 1, 1, True)
+        Catch ex As Exception
+            ExceptionHandler("RunTest", ex, ERRModID)
+        Finally
+            If Me.Channel <> Channels.RD Then RestoreChannelParams(saveStruct)
+            QSTStat = ""
+        End Try
+    End Sub
+
     Public Overrides Sub GetSeriesColor(ByVal Ridx As Integer, ByVal dataColIDX As Integer, ByRef cl As System.Drawing.Color, ByRef LineType As Integer)
         ' Mod wraps the palette, so columns beyond its length reuse the colours.
         cl = VividColors(dataColIDX Mod VividColors.Length)

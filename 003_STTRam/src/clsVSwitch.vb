@@ -133,12 +133,12 @@ Public Class clsVSwitch
             g0 = I2 >> 8 And &HFF
             b0 = I2 And &HFF
             ' Ridx counts from the oldest result because RunTest inserts each new result at index
-            ' 0. The low byte of the HLS value is spread over the cycles: with 208 and 4 cycles,
-            ' column 2 gets 48 + 2*(160/4) = 128.
-            b1 = 48 + dataColIDX * ((b0 - 48) / CInt(Me.colResults(Me.colResults.Count - (Ridx)).GetParameter("Cycles")))
+            ' 0; Ridx 0 (no result set) takes this test's Cycles. The low byte of the HLS value is
+            ' spread over the cycles: with 208 and 4 cycles, column 2 gets 48 + 2*(160/4) = 128.
+            b1 = 48 + dataColIDX * ((b0 - 48) / CInt(If(Ridx > 0 And Ridx <= colResults.Count, Me.colResults(Me.colResults.Count - (Ridx)).GetParameter("Cycles"), mvarCycles)))
             r1 = r0
             g1 = g0
-            cl = Color.FromArgb(&HFFFFFFFFFF000000UL Or modMain.HLStoRGB(r1, g1, b1))
+            cl = Color.FromArgb(&HFF000000 Or modMain.HLStoRGB(r1, g1, b1))
             LineType = 9
         Catch ex As Exception
             ExceptionHandler("GetSeriesColor", ex, ERRModID)

@@ -12,8 +12,7 @@ Public Class clsWriteProb
             colParameters.Add(New clsTestParam("Sweep To (mV)", "SweepTo", Me, SweepTo.GetType, True, True, Nothing, Nothing))
             colParameters.Add(New clsTestParam("Sweep Inc (mV)", "SweepInc", Me, SweepInc.GetType, True, True, Nothing, Nothing))
             ' The type is given explicitly because GetType on a Nullable boxes it. That returns
-            ' Single when there is a value and throws when it is Nothing, and TMR starts as
-            ' Nothing.
+            ' Single when there is a value and throws when it is Nothing.
             colParameters.Add(New clsTestParam("H Bias (Oe)", "HBias", Me, GetType(Nullable(Of Single)), True, True, Nothing, Nothing))
             colParameters.Add(New clsTestParam("Pulse Width (us)", "PulseWidth", Me, PulseWidth.GetType, True, True, Nothing, Nothing))
             colParameters.Add(New clsTestParam("TMR", "TMR", Me, GetType(Nullable(Of Single)), True, True, Nothing, Nothing))
@@ -219,7 +218,7 @@ Public Class clsWriteProb
             
         End Set
     End Property
-    Public Property TMR As Nullable(Of Single)
+    Public Property TMR As Nullable(Of Single) = 0.5F
     Public Property SaveRawRes As Boolean
     Public Property RhPulsePolarity As Boolean = True
 
@@ -320,6 +319,7 @@ Public Class clsWriteProb
                 newr(0) = (Math.Abs(D1h) + Math.Abs(D1)) / 2
                 newr(1) = Math.Round(100.0F * cnth / Cycles)
                 newr(2) = Math.Round(100.0F * cntl / Cycles)
+                newr(3) = InitRes
 
                 dtt.Rows.Add(newr)
             Next
@@ -382,7 +382,7 @@ Public Class clsWriteProb
             Dim r0, r1 As Single
             If OverrideThreshold = 0 Then
                 rampstart = 1000 * (MeasVBias / (Pulsers(CurChan).ROut + InitRes)) 'Convert to uA
-                rampend = 1000 * (MeasVBias / (Pulsers(CurChan).ROut + InitRes / (TMR + 1)))
+                rampend = 1000 * (MeasVBias / (Pulsers(CurChan).ROut + InitRes * (TMR + 1) ^ Polarity))
             Else
                 rampstart = OverrideThreshold
                 rampend = OverrideThreshold
@@ -429,7 +429,7 @@ Public Class clsWriteProb
                     ' in the last column.
                     segCnt = Math.Abs((D0 - r1) / D2) + 1 + 1
                     For ptr = 0 To segCnt - 1
-                        dtt.Rows.Add(Math.Abs(r0 + D2 * ptr), 0, 0, InitRes)
+                        dtt.Rows.Add(Math.Abs(r1 + D2 * ptr), 0, 0, InitRes)
                     Next
                 End If
 
@@ -737,14 +737,14 @@ Public Class clsWriteProb
                 .SetPhasePattern(0, pulselevel, 0, 0)
                 .ContinuousMode = 0
                 .StartSequence()
-                sw.Wait(CSng(mvarPulseWidth / 1000))  'makes sure that pulser has a chance to start
+                sw.Wait(CSng(PulseWidth / 1000))  'makes sure that pulser has a chance to start
                 'Check not running, wait 2 additional pulse width before returning, make sure each pulse is generated completely
-                Do While (.CheckRunStatus Or sw.ElapsedTimems < mvarPulseWidth * 2 / 1000.0) And Not AbortTest
-                    If mvarPulseWidth * 2 / 1000.0 > 100 Then
+                Do While (.CheckRunStatus Or sw.ElapsedTimems < PulseWidth * 2 / 1000.0) And Not AbortTest
+                    If PulseWidth * 2 / 1000.0 > 100 Then
                         System.Windows.Forms.Application.DoEvents()
                     End If
                 Loop
-                sw.Wait(CSng(mvarPulseWidth * 4 / 1000))
+                sw.Wait(CSng(PulseWidth * 4 / 1000))
                 'wait to make sure pulser hardware always has time to finish itself, just in case
                 .TestMode = 1
                 sw.Wait(PulseWidth / 1000)
@@ -990,9 +990,10 @@ Public Class clsWriteProb
                 ' (UBound + 1 of them).
                 ChecknUpdateDataColumns(rslt.Data, 4, UBound(ResDataArray, 1) + 2)
                 ' The raw data is transposed: row r0 - 1 is cycle r0, and each column after "Cycle
-                ' #" is one amplitude. This relies on the table already holding at least Cycles
-                ' rows.
+                ' #" is one amplitude. With more cycles than amplitudes, rows are added for the
+                ' remaining cycles.
                 For r0 = 1 To UBound(ResDataArray, 2)
+                    If r0 > rslt.Data.Rows.Count Then rslt.Data.Rows.Add()
                     rslt.Data.Rows(r0 - 1)(ColNumber + 1) = r0
                     'You can't add results columns at this point, the results arrays are already allocated in a separate
                     'array, so I will put the raw data into datarows with an add

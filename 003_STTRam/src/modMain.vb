@@ -455,6 +455,25 @@ Module modMain
             ExceptionHandler("GVBiasMode", ex, ERRModID)
         End Try
     End Sub
+    ''' <summary>Keys of the tests a linked test runs (Pulse Width's V-Switch); OpenTestMenus initialises those without a form.</summary>
+    Public GUITestKeys As New List(Of String)
+    Public Sub OpenTestMenus()
+        Try
+            Dim prevTest = qst.GetMainModNew.CurTestNet
+            With qst.QuasiParameters
+                For i As Integer = 0 To GUITestKeys.Count - 1
+                    ' Only .NET tests without a form are made current once, so they initialise.
+                    If Not .TestControls.ContainsKey(GUITestKeys(i)) AndAlso .TestListLegacy(GUITestKeys(i)).NETOBJ Then
+                        qst.GetMainModNew.CurTestNet = .TestListLegacy(GUITestKeys(i)).TestPtr
+                    End If
+                Next
+            End With
+            System.Windows.Forms.Application.DoEvents()
+            qst.GetMainModNew.CurTestNet = prevTest
+        Catch ex As Exception
+            ExceptionHandler("OpenTestMenus", ex, ERRModID)
+        End Try
+    End Sub
     Public Function gUserMSGBox(ByRef Prompt As String, Optional ByRef style As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional ByRef title As String = "STTRAM") As MsgBoxResult
         ' Before the application object is assigned, a plain message box is used.
         If qst Is Nothing Then
@@ -1002,13 +1021,13 @@ Module modMain
 
         'Return r,g, or b value from this tridrant
         If hue < (HLSMAX / 6) Then
-            Return CUInt(n1 + ((((n2 - n1) * hue) + (HLSMAX / 12)) / (HLSMAX / 6)))
+            Return CUInt(n1 + ((((CInt(n2) - n1) * hue) + (HLSMAX / 12)) / (HLSMAX / 6)))
         End If
         If hue < (HLSMAX / 2) Then
             Return n2
         End If
         If hue < ((HLSMAX * 2 / 3)) Then
-            Return CUInt(n1 + ((((n2 - n1) * (((HLSMAX * 2 / 3)) - hue)) + (HLSMAX / 12)) / (HLSMAX / 6)))
+            Return CUInt(n1 + ((((CInt(n2) - n1) * (((HLSMAX * 2 / 3)) - hue)) + (HLSMAX / 12)) / (HLSMAX / 6)))
         Else
             Return n1
         End If

@@ -5,7 +5,8 @@
 ' With --run the test runs once without the window (as the host's scripted run does); its
 ' parameters and results are printed and the start ends. Each --set first gives a parameter (by
 ' the name its grid shows) a value, as typing it into the parameter grid does; "<TestID>:<Parameter>"
-' names a parameter of another test (e.g. the test a linked test runs).
+' names a parameter of another test (e.g. the test a linked test runs); a name no parameter has is
+' the test's member of that name, a setting its form holds outside the grid (e.g. ResistanceThreshold).
 Imports System.IO
 Imports System.Reflection
 
@@ -61,7 +62,9 @@ Module Program
         For Each nameValue In paramValues
             Dim kv() As String = nameValue.Split({"="c}, 2), name() As String = kv(0).Split(":"c)
             Dim target As Quasi97.clsQSTTestNET = If(name.Length > 1, Qst.QuasiParameters.Test(name(0).Trim(), -1), test)
-            target.colParameters.First(Function(p) String.Equals(p.Name, name.Last().Trim(), StringComparison.OrdinalIgnoreCase)).Value = kv(1)
+            Dim param = target.colParameters.FirstOrDefault(Function(p) String.Equals(p.Name, name.Last().Trim(), StringComparison.OrdinalIgnoreCase))
+            ' A setting the test's form holds outside the grid is the test's member of that name.
+            If param IsNot Nothing Then param.Value = kv(1) Else CallByName(target, name.Last().Trim(), CallType.Let, kv(1))
         Next
         Console.WriteLine("Test: " & shell.TestID & "." & shell.UserName)
         Console.WriteLine("Parameters:")

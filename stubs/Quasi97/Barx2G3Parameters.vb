@@ -33,6 +33,31 @@ Public Class cls2xBarG3
     Public Sub FastReadHeadGround(ByVal ground As Boolean)
     End Sub
 
-    Public Sub SafeSwitch(ByVal ch As Short, ByVal elgPins As Short, ByVal auxMode As Short, ByVal bias1 As Double, ByVal bias2 As Double, ByVal onInRead As Short)
+    ''' <summary>
+    ''' Switches aux/ELG channel ch (eDACCHAN): its pin selection and mode, both DACs of its pair
+    ''' (bias1 the even, bias2 the odd one) and whether it drives (enable).
+    ''' </summary>
+    Public Sub SafeSwitch(ByVal ch As Short, ByVal pins As Short, ByVal mode As Short, ByVal bias1 As Double, ByVal bias2 As Double, ByVal enable As Short)
+        ELGPins(ch) = pins
+        AuxBiasMode(ch) = mode
+        AuxBias(ch And Not 1) = CSng(bias1)
+        AuxBias((ch And Not 1) + 1) = CSng(bias2)
+        AuxBiasEnable(ch) = enable
     End Sub
+
+    ''' <summary>
+    ''' The current (mA) through a load of r Ohm from the aux/ELG DAC that the selected mux reads on
+    ''' read channel ch: DAC ch on the aux (DFH) muxes, DAC 2 + ch on the ELG muxes, its value while
+    ''' enabled, less what the input's 500 kOhm takes unless FeatureVector has bit 4; Nothing on the
+    ''' read path's muxes.
+    ''' </summary>
+    Friend Function AuxCurrent(ByVal ch As Integer, ByVal r As Double) As Double?
+        Dim dac As Integer
+        Select Case MuxAddr
+            Case &HFC, &H99 : dac = ch And 1
+            Case &HFD, &HBA, &HFE, &HDB, &H7F, &H66, &HF8, 152 : dac = 2 + (ch And 1)
+            Case Else : Return Nothing
+        End Select
+        Return If(AuxBiasEnable(dac) <> 0, AuxBias(dac), 0) * If(CheckFeatureBit(4), 1, 500000 / (r + 500000))
+    End Function
 End Class

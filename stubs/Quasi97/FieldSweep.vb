@@ -33,10 +33,16 @@ Partial Public Class QST2001Plus
         CaptureInput = readChannels
     End Sub
 
-    ''' <summary>Sweeps the FIFO's field and keeps both channels' readings (µV) in slot cycle - 1.</summary>
+    ''' <summary>
+    ''' Sweeps the FIFO's field and keeps both channels' readings (µV) in slot cycle - 1. Each point
+    ''' holds its field for the point time of the capture timing, main EEPROM field 16 (ms; 0 unless
+    ''' set), before it is read.
+    ''' </summary>
     Public Sub TCSplitCaptureWaveform(ByRef pd(,,) As Single, ByVal cycle As Short, ByVal passes As Short)
+        Dim pointNs As Double = Val(MainEE.EEGetField(16)) * 1000000.0
         For i As Integer = 0 To Math.Min(fifo.Length, pd.GetLength(1)) - 1
             SetField(FieldChannel, CSng(fifo(i)))
+            Tester.Cell.HoldField(fifo(i), pointNs)
             pd(0, i, cycle - 1) = CSng(HReadAmp(0, captureAverages) * 1000000.0)
             pd(1, i, cycle - 1) = CSng(HReadAmp(1, captureAverages) * 1000000.0)
         Next

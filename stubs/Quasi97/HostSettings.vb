@@ -219,10 +219,10 @@ Partial Public Class cls2xBarG3
         End Set
     End Property
 
-    ''' <summary>The largest value of an aux bias DAC.</summary>
+    ''' <summary>The largest value of an aux bias DAC (mA; its 32768 counts span it).</summary>
     Public ReadOnly Property AuxBiasMaxVal(ByVal ch As Integer, ByVal mode As EAuxMode) As Single
         Get
-            Return 1000
+            Return 10
         End Get
     End Property
 

@@ -47,6 +47,7 @@ Public Class clsParameterSet
     Public Sub RegisterNullableParams(ByVal params As List(Of clsTestParam))
         For Each p In params.Where(Function(x) x.AllowNull)
             If Not NullableParams.Contains(p) Then NullableParams.Add(p)
+            p.ParamSet = Me
         Next
     End Sub
 

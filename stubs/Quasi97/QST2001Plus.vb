@@ -63,13 +63,16 @@ Public Class QST2001Plus
     ''' <summary>
     ''' Low-gain reading of a channel (V). On the current-sense mux with the channel's pulser driving:
     ''' (I·RRef + offset + V·VDep)/1000 of that board's sense path (I mA, V its output mV), which
-    ''' MeasureQSTI inverts; on any other mux the cell's voltage I·R/1000.
+    ''' MeasureQSTI inverts; on an aux/ELG mux the cell's voltage under that DAC's current; on any
+    ''' other mux the cell's voltage I·R/1000 (the one cell's, whichever channel biases it).
     ''' </summary>
     Public Function HReadLoGain(ByVal ch As Short, Optional ByVal avg As Short = 1, Optional ByVal mode As Integer = 0) As Single
         Tester.Settle()
+        Dim aux As Double? = Tester.FrontEnd.AuxCurrent(ch, Tester.Cell.Resistance)
+        If aux.HasValue Then Return CSng(aux.Value * Tester.Cell.Resistance / 1000)
         Dim b As PulserBoard = Tester.Board(ch)
         If Tester.FrontEnd.MuxAddr = CurrentSenseMux AndAlso b IsNot Nothing AndAlso b.Drives Then Return CSng(b.SenseReading(Tester.Current(ch)) / 1000)
-        Return CSng(Tester.Current(ch) * Tester.Cell.Resistance / 1000)
+        Return CSng(Tester.CellVoltage() / 1000)
     End Function
 
     ''' <summary>Resistance read on a channel at a bias (V): the cell's.</summary>
@@ -78,10 +81,19 @@ Public Class QST2001Plus
         Return CSng(Tester.Cell.Resistance)
     End Function
 
-    ''' <summary>Amplitude reading of a channel (V): the magnitude of the cell's voltage.</summary>
+    ''' <summary>
+    ''' Amplitude reading of a channel (V): with the channel's pulser driving (its voltage mode) the
+    ''' read channel carries that board's current sense, (I·RRef + offset + V·VDep)/1000, which the
+    ''' code's VBias conversions divide by RRef; otherwise (and on an aux/ELG mux, under that DAC's
+    ''' current) the magnitude of the cell's voltage.
+    ''' </summary>
     Public Function HReadAmp(ByVal ch As Short, ByVal avg As Short) As Single
         Tester.Settle()
-        Return CSng(Math.Abs(Tester.Current(ch) * Tester.Cell.Resistance) / 1000)
+        Dim aux As Double? = Tester.FrontEnd.AuxCurrent(ch, Tester.Cell.Resistance)
+        If aux.HasValue Then Return CSng(Math.Abs(aux.Value * Tester.Cell.Resistance) / 1000)
+        Dim b As PulserBoard = Tester.Board(ch)
+        If b IsNot Nothing AndAlso b.Drives Then Return CSng(b.SenseReading(Tester.Current(ch)) / 1000)
+        Return CSng(Math.Abs(Tester.CellVoltage()) / 1000)
     End Function
 
     Public Sub AdjustOffset()

@@ -141,7 +141,8 @@ Public Class PulserBoard
     End Sub
 
     ''' <summary>
-    ''' Runs the sequence of the test mode (offset 0, bits 0-3) for offsets 3/4 + 1 repetitions, each
+    ''' Runs the sequence of the test mode (offset 0, bits 0-3) for offsets 3/4 repetitions (+ 1 in
+    ''' mode 3, for which the driver writes one less), each
     ''' phase the width of offsets 19/20: 2 saw ramp (offsets 5-7); 3 phases 0, 1; 4 phases 0-3;
     ''' 7 phases 0, 1, measure at phase 2's level, 3, measure; 8 a ramp per repetition from phase 3
     ''' (stepping away from 0) and from phase 1, alternating, the first negative when the step's bit
@@ -157,7 +158,7 @@ Public Class PulserBoard
     ''' </summary>
     Private Sub Run()
         Dim ns As Double = (16777216 - (((reg(Base + 19) And &HFF00) << 8) Or reg(Base + 20))) * 5
-        Dim reps As Long = ((CLng(reg(Base + 4)) << 16) Or reg(Base + 3)) + 1
+        Dim reps As Long = ((CLng(reg(Base + 4)) << 16) Or reg(Base + 3)) + If((reg(Base) And 15) = 3, 1, 0)
         Dim p() As Integer = {reg(Base + 8), reg(Base + 9), reg(Base + 10), reg(Base + 11)}
         Dim pulses As Long, rising As Integer, falling As Integer, extraNs As Double, sixPhase(1) As Integer
         Dim apply As Action(Of Integer) = Sub(code)

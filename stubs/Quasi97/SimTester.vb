@@ -73,6 +73,11 @@ Public Class SimTester
         Return Bias(ch) / (Cell.Resistance + If(b IsNot Nothing AndAlso b.Drives, b.ROut, 0))
     End Function
 
+    ''' <summary>The voltage across the one cell (mV), which every channel's voltage reading sees: that of the channel biasing it most.</summary>
+    Friend Function CellVoltage() As Double
+        Return Enumerable.Range(0, Boards.Count).Select(Function(ch) Current(ch) * Cell.Resistance).OrderBy(Function(v) Math.Abs(v)).Last()
+    End Function
+
     ''' <summary>
     ''' Lets the cell feel the bias it held since the last call (the strongest channel's); every
     ''' access to the tester calls it first.
@@ -128,6 +133,22 @@ Public Class MTJCell
     Public Sub ApplyField(ByVal oe As Double)
         If oe > Hc + Hoff Then High = True
         If oe < -Hc + Hoff Then High = False
+    End Sub
+
+    ''' <summary>
+    ''' A field (Oe) held on the cell for t ns: beyond ±Hc+Hoff as ApplyField; short of it the field
+    ''' switches the cell toward its sign with probability 1 - exp(-(t/Tau0)·exp(-Delta·(1 - |oe - Hoff|/Hc)²))
+    ''' (the thermally activated switching of the same barrier, lowered by the field), drawn from the
+    ''' same budget as the pulses.
+    ''' </summary>
+    Public Sub HoldField(ByVal oe As Double, ByVal ns As Double)
+        ApplyField(oe)
+        Dim h As Double = (oe - Hoff) / Hc
+        If ns <= 0 OrElse h = 0 OrElse (h > 0) = High OrElse Math.Abs(h) >= 1 Then Exit Sub
+        budget -= ns / Tau0 * Math.Exp(-Delta * (1 - Math.Abs(h)) ^ 2)
+        If budget > 0 Then Exit Sub
+        High = h > 0
+        budget = -Math.Log(1 - rnd.NextDouble())
     End Sub
 
     ''' <summary>V mV across the cell for t ns; True when it switched.</summary>

@@ -214,6 +214,8 @@ Public Class clsTestParam
     <Browsable(False)> Public ReadOnly Property Options As Object
     ''' <summary>"-" (no value) is accepted.</summary>
     <Browsable(False)> Public Property AllowNull As Boolean
+    ''' <summary>The parameter set the parameter is registered with (RegisterNullableParams).</summary>
+    Friend ParamSet As clsParameterSet
 
     Public Sub New(ByVal DisplayName As String, ByVal PropName As String, ByVal ownerObj As Object, ByVal valueType As Type,
                    Optional ByVal isSweepable As Boolean = False, Optional ByVal isAdaptive As Boolean = False,
@@ -249,6 +251,12 @@ Public Class clsTestParam
             p.SetValue(owner, Parse(text, p.PropertyType))
         End Set
     End Property
+
+    ''' <summary>Gives the test's property value (Nothing: empty) through its setter.</summary>
+    Friend Sub Assign(ByVal v As Object)
+        Dim p As PropertyInfo = Target
+        p.SetValue(owner, If(v Is Nothing, Nothing, Convert.ChangeType(v, If(Nullable.GetUnderlyingType(p.PropertyType), p.PropertyType))))
+    End Sub
 
     Private Function Parse(ByVal text As String, ByVal t As Type) As Object
         text = If(text, "").Trim()
@@ -304,9 +312,27 @@ Public Class TestShell
         If NETOBJ Then RunTestNET(CType(TestPtr, clsQSTTestNET)) Else TestPtr.RunTest()
     End Sub
 
-    ''' <summary>Runs a .NET test once, as the host's run (and its scripted run) does.</summary>
+    ''' <summary>
+    ''' Runs a .NET test once, as the host's run (and its scripted run) does. Its empty parameters
+    ''' registered with a parameter set take, for the run, the set's current value of the same name
+    ''' when it has one (e.g. "H Bias (Oe)" from the linked H-Transfer result), and are empty again
+    ''' after it.
+    ''' </summary>
     Public Shared Sub RunTestNET(ByVal testPtr As clsQSTTestNET)
-        testPtr.RunTest()
+        Dim filled As New List(Of clsTestParam)
+        For Each p In testPtr.colParameters.Where(Function(x) x.ParamSet IsNot Nothing AndAlso x.RawValue Is Nothing)
+            Dim v As Object = p.ParamSet.GetCurrentValue(p.Name)
+            If v Is Nothing Then Continue For
+            p.Assign(v)
+            filled.Add(p)
+        Next
+        Try
+            testPtr.RunTest()
+        Finally
+            For Each p In filled
+                p.Assign(Nothing)
+            Next
+        End Try
     End Sub
 End Class
 

@@ -82,9 +82,9 @@ Public Class DiagnosticsTests
 
             ' "#, Type, Location", then the records last first: type 1 rising (to low), 2 falling
             Dim rows = diag.lstStatus.Items.Cast(Of String)().Skip(1).Reverse().Select(Function(l) l.Split(","c).Select(Function(x) CInt(x)).ToArray()).ToArray()
-            Assert.Equal(5, rows.Length)
+            Assert.Equal(4, rows.Length)
             Assert.Equal({0, 0, 33}, rows(0)) ' low already: no switch down to -1000 mV, 33 steps
-            For r As Integer = 1 To 4
+            For r As Integer = 1 To 3
                 Assert.Equal(If(r Mod 2 = 1, 2, 1), rows(r)(1))
                 ' 1 us pulses of 200 + 25n mV: p < 0.001 up to n = 4 (300 mV), > 0.99 by n = 7
                 Assert.InRange(rows(r)(2), 5, 7)

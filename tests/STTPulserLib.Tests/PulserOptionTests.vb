@@ -94,8 +94,8 @@ Public Class PulserOptionTests
 
         Dim rising, falling As Integer
         pulser.LoadTransitionCounters(rising, falling)
-        Assert.Equal(CInt(pulser.Repeatitions), rising) ' every -500 mV write to low
-        Assert.Equal(CInt(pulser.Repeatitions) - 1, falling) ' every later +500 mV write to high
+        Assert.Equal(10, rising) ' every -500 mV write to low
+        Assert.Equal(9, falling) ' every later +500 mV write to high
     End Sub
 
     <Fact>

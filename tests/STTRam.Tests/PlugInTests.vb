@@ -123,9 +123,8 @@ Public Class PlugInTests
         Dim qst As Quasi97.Application = Nothing
         Dim addIn = LoadPlugIn(qst)
         qst.QuasiParameters.AddTestOfEachClass()
-        ' Pulse Width's form (".ucPulseWidth") is not part of 003 yet.
         Dim failures As New List(Of String)
-        For Each ts In qst.QuasiParameters.Tests.Where(Function(s) s.TestID <> "Pulse Width").ToList()
+        For Each ts In qst.QuasiParameters.Tests.ToList()
             Dim messages = Printed(Sub()
                                        Dim ctl As Control = qst.QuasiParameters.CreateTestForm(ts)
                                        Using win As New Form

@@ -8,81 +8,11 @@ Imports Xunit
 ' the simulated cell of tester.ini and check the results against its law: a pulse of V mV for t ns
 ' switches it with probability 1 - exp(-(t/Tau0)·exp(-Delta·(1 - |V|/Vc))).
 Public Class TestJobTests
-    Implements IDisposable
-
-    Private ReadOnly qst As Quasi97.Application
-    Private ReadOnly cell As Quasi97.MTJCell
-    Private ReadOnly sttRam As New STTRam.Application
-    Private ReadOnly printed As New IO.StringWriter
-    Private ReadOnly consoleOut As IO.TextWriter = Console.Out
-    Private ReadOnly window As New Form
+    Inherits PlugInBench
 
     Public Sub New()
-        Console.SetOut(printed)
-        Quasi97.Application.Scripted = True
-        qst = New Quasi97.Application
-        Dim settings = qst.Tester.Settings
-        qst.HOptionManager.AddModule("STTPulserLib.clsHOption", "0", "STTPulser", settings("Pulser0Serial"))
-        qst.HOptionManager.AddModule("STTPulserLib.clsHOption", "1", "STTPulser", settings("Pulser1Serial"))
-        qst.HOptionManager.AddModule("QPSSplitLib.clsHOption", "*", "QPS Splitter", "")
-        sttRam.Initialize2(qst)
-        Call New STTMRAM2.Application().Initialize2(qst)
-        qst.QuasiParameters.AddTestOfEachClass()
-        cell = qst.Tester.Cell
+        MyBase.New(New STTMRAM2.Application())
     End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        window.Dispose()
-        sttRam.Dispose()
-        Console.SetOut(consoleOut)
-    End Sub
-
-    ''' <summary>The message boxes the host printed ("[title] prompt -> answer").</summary>
-    Private Function Messages() As String
-        Return String.Join(vbLf, printed.ToString().Split({vbLf}, StringSplitOptions.None).Where(Function(l) l.StartsWith("[")))
-    End Function
-
-    Private Function Test(ByVal testID As String) As Object
-        Return qst.QuasiParameters.Test(testID, -1)
-    End Function
-
-    ''' <summary>Gives parameters ("Name=value") values as the host's parameter grid does.</summary>
-    Private Shared Sub SetParams(ByVal test As Quasi97.clsQSTTestNET, ByVal ParamArray nameValues() As String)
-        For Each nv In nameValues
-            Dim kv() As String = nv.Split("="c)
-            test.colParameters.First(Function(p) p.Name = kv(0)).Value = kv(1)
-        Next
-    End Sub
-
-    ''' <summary>The registered form of a test as the host creates it (RunTimeInit), shown.</summary>
-    Private Function OpenForm(ByVal testID As String) As Quasi97.ucGenericTestForm
-        Dim ctl As Control = qst.QuasiParameters.CreateTestForm(qst.QuasiParameters.TestObj(testID, -1))
-        window.Controls.Add(ctl)
-        window.Show()
-        System.Windows.Forms.Application.DoEvents()
-        Return CType(ctl, Quasi97.ucGenericTestForm)
-    End Function
-
-    Private Shared Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
-        Return CType(form.Controls.Find(name, True).Single(), T)
-    End Function
-
-    ''' <summary>Types text into a box of the form and leaves it, so its Leave handler takes it.</summary>
-    Private Shared Sub TypeInto(ByVal form As Control, ByVal box As String, ByVal text As String)
-        Dim c As Control = Find(Of Control)(form, box)
-        c.Text = text
-        GetType(Control).GetMethod("OnLeave", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
-    End Sub
-
-    ''' <summary>-ln(1 - P) of one pulse of mV for ns on the cell.</summary>
-    Private Function Hazard(ByVal mV As Double, ByVal ns As Double) As Double
-        Return ns / cell.Tau0 * Math.Exp(-cell.Delta * (1 - Math.Abs(mV) / cell.Vc))
-    End Function
-
-    ''' <summary>Switching probability (%) of one pulse of mV for ns on the cell.</summary>
-    Private Function Percent(ByVal mV As Double, ByVal ns As Double) As Double
-        Return 100 * (1 - Math.Exp(-Hazard(mV, ns)))
-    End Function
 
     ''' <summary>Asserts that each probability (%) of a sweep's rows is the cell's within 5 %.</summary>
     Private Sub AssertLaw(ByVal rows As IEnumerable(Of DataRow), ByVal percentOf As Func(Of Double, Double))

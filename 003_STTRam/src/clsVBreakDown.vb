@@ -926,24 +926,9 @@ Public Class clsVBreakDown
                 plotIdx = 0
                 For idx = 0 To FailOnParams.Count - 1
                     With FailOnParams(idx)
-                        Dim CT As Quasi97.TestShell = qst.QuasiParameters.TestListLegacy(.eTest)
-                        If CT.TestPtr Is Me Then
-                            MeasVals(idx).Value = LastResistanceReading
-                        Else
-                            ' The chosen statistic of the result (Results columns 1-7: AVG ... COD).
-                            For Each rrow As DataRow In CT.TestPtr.colResults(If(CT.NETOBJ, 0, 1)).Results.Rows
-                                If CStr(rrow(0)) = .eResult Then MeasVals(idx).Value = Val(rrow(CInt(.eStat)))
-                            Next
-                        End If
+                        MeasVals(idx).Value = FailOnValue(FailOnParams(idx), Me, LastResistanceReading, MeasVals(idx).Value)
                         If stp < 0 Then BaseVals(idx) = MeasVals(idx).Value
-                        Select Case .DeltaDir
-                            Case FailOnParam.eDeltaDir.POS
-                                MeasVals(idx).DeltaVal = MeasVals(idx).Value - BaseVals(idx)
-                            Case FailOnParam.eDeltaDir.NEG
-                                MeasVals(idx).DeltaVal = BaseVals(idx) - MeasVals(idx).Value
-                            Case Else
-                                MeasVals(idx).DeltaVal = Abs(MeasVals(idx).Value - BaseVals(idx))
-                        End Select
+                        MeasVals(idx).DeltaVal = FailOnDelta(FailOnParams(idx), MeasVals(idx).Value, BaseVals(idx))
                         drow(idx + 1) = MeasVals(idx).Value
                         If .ePlot Then
                             RaiseNewDataAvailable(colResults.Count, idx + 1, rslt.Data.Rows.Count - 1, plotIdx)

@@ -383,6 +383,30 @@ Module modMain
             RestoreChannelParams(saveStruct)
         End If
     End Sub
+    ''' <summary>
+    ''' The value a fail-on entry reads after a stress step: ownValue when the entry names the
+    ''' running test itself, else the chosen statistic of the named test's result (Results columns
+    ''' 1-7: AVG ... COD); lastValue when that result has no such row.
+    ''' </summary>
+    Public Function FailOnValue(ByVal fop As FailOnParam, ByVal self As Object, ByVal ownValue As Single, ByVal lastValue As Single) As Single
+        Dim CT As Quasi97.TestShell = qst.QuasiParameters.TestListLegacy(fop.eTest)
+        If CT.TestPtr Is self Then Return ownValue
+        For Each rrow As DataRow In CT.TestPtr.colResults(If(CT.NETOBJ, 0, 1)).Results.Rows
+            If CStr(rrow(0)) = fop.eResult Then lastValue = Val(rrow(CInt(fop.eStat)))
+        Next
+        Return lastValue
+    End Function
+    ''' <summary>The change of a fail-on value from its first reading, in the entry's direction.</summary>
+    Public Function FailOnDelta(ByVal fop As FailOnParam, ByVal value As Single, ByVal base As Single) As Single
+        Select Case fop.DeltaDir
+            Case FailOnParam.eDeltaDir.POS
+                Return value - base
+            Case FailOnParam.eDeltaDir.NEG
+                Return base - value
+            Case Else
+                Return Math.Abs(value - base)
+        End Select
+    End Function
     Public Function ProperMuxAddr(ByVal testtype As Channels, Optional ByRef for2pt As Boolean = False) As Short
         Select Case testtype
             Case Channels.aux

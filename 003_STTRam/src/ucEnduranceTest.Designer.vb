@@ -339,7 +339,7 @@ Partial Class ucEnduranceTest
         'txtVswpos
         '
         Me.txtVswpos.AcceptsReturn = True
-        Me.txtVswpos.Location = New System.Drawing.Point(103, 0)
+        Me.txtVswpos.Location = New System.Drawing.Point(103, 20)
         Me.txtVswpos.Name = "txtVswpos"
         Me.txtVswpos.Size = New System.Drawing.Size(49, 20)
         Me.txtVswpos.TabIndex = 16
@@ -347,7 +347,7 @@ Partial Class ucEnduranceTest
         'txtVSwNeg
         '
         Me.txtVSwNeg.AcceptsReturn = True
-        Me.txtVSwNeg.Location = New System.Drawing.Point(103, 20)
+        Me.txtVSwNeg.Location = New System.Drawing.Point(103, 0)
         Me.txtVSwNeg.Name = "txtVSwNeg"
         Me.txtVSwNeg.Size = New System.Drawing.Size(49, 20)
         Me.txtVSwNeg.TabIndex = 15

@@ -40,12 +40,14 @@ Partial Public Class QST2001Plus
     ''' </summary>
     Public Sub TCSplitCaptureWaveform(ByRef pd(,,) As Single, ByVal cycle As Short, ByVal passes As Short)
         Dim pointNs As Double = Val(MainEE.EEGetField(16)) * 1000000.0
+        Tester.Cell.Sweeping = True
         For i As Integer = 0 To Math.Min(fifo.Length, pd.GetLength(1)) - 1
             SetField(FieldChannel, CSng(fifo(i)))
             Tester.Cell.HoldField(fifo(i), pointNs)
             pd(0, i, cycle - 1) = CSng(HReadAmp(0, captureAverages) * 1000000.0)
             pd(1, i, cycle - 1) = CSng(HReadAmp(1, captureAverages) * 1000000.0)
         Next
+        Tester.Cell.Sweeping = False
     End Sub
 
     ''' <summary>Scales the slot's raw samples to µV: the capture keeps µV already.</summary>

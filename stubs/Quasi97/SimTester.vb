@@ -79,8 +79,8 @@ Public Class SimTester
     End Function
 
     ''' <summary>
-    ''' Lets the cell feel the bias it held since the last call (the strongest channel's); every
-    ''' access to the tester calls it first.
+    ''' Lets the cell feel the bias (the strongest channel's) and the field it held since the last
+    ''' call; every access to the tester calls it first.
     ''' </summary>
     Friend Sub Settle()
         Cell.Hold(Enumerable.Range(0, Boards.Count).Select(AddressOf Bias).OrderBy(Function(v) Math.Abs(v)).Last())
@@ -104,9 +104,9 @@ End Class
 ''' The MTJ cell: low (Rlow) or high (Rhigh). A field beyond +Hc+Hoff sets it high, below -Hc+Hoff
 ''' low. A voltage V (mV) across it for t ns switches it toward high when V is positive and toward
 ''' low when negative, with probability 1 - exp(-(t/Tau0)·exp(-Delta·(1 - |V|/Vc))); a read bias
-''' held over time acts by the same law. The law is drawn as one exponential budget of
-''' (t/Tau0)·exp(...) that pulses and holds spend, so the seeded Random is used once per switch and
-''' runs repeat.
+''' held over time acts by the same law, and a field held over time by HoldField's. The law is
+''' drawn as one exponential budget of (t/Tau0)·exp(...) that pulses and holds spend, so the seeded
+''' Random is used once per switch and runs repeat.
 ''' </summary>
 Public Class MTJCell
     Public ReadOnly Rlow, Rhigh, Vc, Hc, Hoff, Delta, Tau0 As Double
@@ -116,6 +116,10 @@ Public Class MTJCell
     Private budget As Double
     Private ReadOnly clock As Stopwatch = Stopwatch.StartNew()
     Private lastNs As Double
+    ''' <summary>The field (Oe) on the cell, which Hold keeps acting over the real time it is held.</summary>
+    Private fieldOe As Double
+    ''' <summary>True during the fast sweep's capture, whose points hold their field for the capture time, not the real time.</summary>
+    Friend Sweeping As Boolean
 
     Friend Sub New(ByVal rlow As Double, ByVal rhigh As Double, ByVal vc As Double, ByVal hc As Double, ByVal hoff As Double, ByVal delta As Double, ByVal tau0 As Double, ByVal seed As Integer)
         Me.Rlow = rlow : Me.Rhigh = rhigh : Me.Vc = vc : Me.Hc = hc : Me.Hoff = hoff : Me.Delta = delta : Me.Tau0 = tau0
@@ -131,6 +135,7 @@ Public Class MTJCell
 
     ''' <summary>A field (Oe) on the cell. A field sweep is a loop of this with readings between.</summary>
     Public Sub ApplyField(ByVal oe As Double)
+        fieldOe = oe
         If oe > Hc + Hoff Then High = True
         If oe < -Hc + Hoff Then High = False
     End Sub
@@ -161,10 +166,11 @@ Public Class MTJCell
         Return True
     End Function
 
-    ''' <summary>The bias mV held since the last call.</summary>
+    ''' <summary>The bias mV and the field held since the last call.</summary>
     Friend Sub Hold(ByVal mV As Double)
         Dim now As Double = clock.Elapsed.TotalMilliseconds * 1000000.0
         Pulse(mV, now - lastNs)
+        If Not Sweeping Then HoldField(fieldOe, now - lastNs)
         lastNs = now
     End Sub
 End Class

@@ -474,15 +474,15 @@ Partial Public Class QuasiParameters
     ''' <summary>
     ''' Makes a test object of a registered class (as opening a setup that holds it does): the
     ''' class registered for TestID, setup number Setup (0: the next free one), its database set
-    ''' and its parameters restored.
+    ''' and its parameters restored. Its key is the name the add-ins show for it, TestID.UserName.
     ''' </summary>
     Public Function AddTest(ByVal TestID As String, Optional ByVal Setup As Short = 0) As TestShell
         Dim r As RegisteredTestClass = classRegistry(TestID)
         If Setup <= 0 Then Setup = CShort(testList.Where(Function(x) String.Equals(x.TestID, r.TestID, StringComparison.OrdinalIgnoreCase)).Select(Function(x) CInt(x.Setup)).DefaultIfEmpty(0).Max() + 1)
         Dim t As clsQSTTestNET = CType(Activator.CreateInstance(FindClass(r.ClassName, r.Group)), clsQSTTestNET)
         t.Setup = Setup
-        t.Key = r.TestID & "." & Setup
         t.UserName = "Setup " & Setup
+        t.Key = r.TestID & "." & t.UserName
         Dim shell As New TestShell(t.Key, r.TestID, Setup, t)
         AddShell(shell)
         t.SetDBase(SetupTmpFileName)

@@ -11,10 +11,20 @@ Imports Xunit
 Public Class LinkedTests
     Inherits PlugInBench
 
-    ''' <summary>A fail-on entry that stops the run when MTJ Resistance's resistance leaves its limits.</summary>
-    Private Function ResistanceFailOn(ByVal maxOhm As Single, ByVal delta As Single) As STTRam.FailOnParam
-        Return New STTRam.FailOnParam With {.eTest = qst.QuasiParameters.TestObj("MTJ Resistance", -1).Key, .eResult = "Resistance (Ohm)",
-                                            .eStop = True, .eMax = maxOhm, .eDelta = delta}
+    ''' <summary>
+    ''' Opens the form of testID with a fail-on row that stops the run when MTJ Resistance's
+    ''' resistance leaves its limits; its test is picked in the row's Test combo as a user picks it.
+    ''' </summary>
+    Private Function OpenWithResistanceFailOn(ByVal testID As String, ByVal failOns As List(Of STTRam.FailOnParam), ByVal maxOhm As Single, ByVal delta As Single) As Object
+        failOns.Add(New STTRam.FailOnParam With {.eResult = "Resistance (Ohm)", .eStop = True, .eMax = maxOhm, .eDelta = delta})
+        Dim form = OpenForm(testID)
+        Dim grd = Find(Of DataGridView)(form, "grdFailOns")
+        grd.CurrentCell = grd.Rows(0).Cells("colTest")
+        grd.BeginEdit(True)
+        Dim combo = CType(grd.EditingControl, ComboBox)
+        combo.SelectedIndex = combo.FindStringExact("MTJ Resistance.Setup 1")
+        grd.EndEdit()
+        Return form
     End Function
 
     <Fact>
@@ -47,9 +57,8 @@ Public Class LinkedTests
 
     <Fact>
     Public Sub VBreakdownStopsAtTheStressStepThatSwitchesTheCellAsItsFailOnTestSees()
-        Dim form = OpenForm("V-Breakdown")
         Dim vb As STTRam.clsVBreakDown = Test("V-Breakdown")
-        vb.FailOnParams.Add(ResistanceFailOn(10000, CSng((cell.Rhigh - cell.Rlow) / 2)))
+        Dim form = OpenWithResistanceFailOn("V-Breakdown", vb.FailOnParams, 10000, CSng((cell.Rhigh - cell.Rlow) / 2))
         TypeInto(form, "txtResetField", "-300")
         TypeInto(form, "txtFrom", "100")
         TypeInto(form, "txtTo", "400")
@@ -78,14 +87,24 @@ Public Class LinkedTests
         Assert.Equal(CSng(rows.Last()(0)), CSng(form.grfdata.PeData.X(0, rows.Count - 1)))
     End Sub
 
+    ''' <summary>Types text into the box a user finds beside the label caption (same row, nearest to its right).</summary>
+    Private Shared Sub TypeBeside(ByVal form As Control, ByVal caption As String, ByVal text As String)
+        Dim all As Func(Of Control, IEnumerable(Of Control)) = Nothing
+        all = Function(c) c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(all(x)))
+        Dim lbl As Label = all(form).OfType(Of Label)().Single(Function(l) l.Text = caption)
+        Dim box As TextBox = lbl.Parent.Controls.OfType(Of TextBox)().Where(Function(t) t.Left >= lbl.Right - 5).
+            OrderBy(Function(t) 10 * Math.Abs(t.Top + t.Height / 2 - lbl.Top - lbl.Height / 2) + t.Left - lbl.Right).First()
+        TypeInto(form, box.Name, text)
+    End Sub
+
     <Fact>
     Public Sub EnduranceCyclesTheCellAndStopsWhenItsFailOnTestReadsTheHighStateAboveItsMax()
-        Dim form = OpenForm("Endurance")
         Dim en As STTRam.clsEnduranceTest = Test("Endurance")
         ' The last phase of each repetition writes the cell high.
-        en.FailOnParams.Add(ResistanceFailOn(CSng((cell.Rlow + cell.Rhigh) / 2), 10000))
-        SetParams(en, "Sweep From=10", "Sweep To=1000", "Sweep Inc=10", "Max Iterations=2000", "Rl Pulse Amp (mV)=-600", "Rh Pulse Amp (mV)=600",
-                  "Pulse Width (us)=0.1")
+        Dim form = OpenWithResistanceFailOn("Endurance", en.FailOnParams, CSng((cell.Rlow + cell.Rhigh) / 2), 10000)
+        SetParams(en, "Sweep From=10", "Sweep To=1000", "Sweep Inc=10", "Max Iterations=2000", "Pulse Width (us)=0.1")
+        TypeBeside(form, "Rh Pulse Amp (mV)", "600")
+        TypeBeside(form, "Rl Pulse Amp (mV)", "-600")
         Quasi97.TestShell.RunTestNET(en)
 
         Dim r = en.colResults(0)
@@ -97,24 +116,6 @@ Public Class LinkedTests
         Assert.Equal(1, form.grfdata.PeData.Subsets)
         Assert.Equal("10", r.GetParameter("Sweep From"))
     End Sub
-
-    ''' <summary>
-    ''' The mean switching field (from Hoff) of a staircase sweep from far below by stepOe, each
-    ''' point held ms, as the cell's law gives it.
-    ''' </summary>
-    Private Function MeanSwitchingField(ByVal fromOe As Double, ByVal stepOe As Double, ByVal ms As Double) As Double
-        Dim survive As Double = 1, mean As Double = 0, oe As Double = fromOe
-        Do
-            oe += stepOe
-            Dim h As Double = (oe - cell.Hoff) / cell.Hc
-            If h >= 1 Then Return mean + survive * (oe - cell.Hoff)
-            If h > 0 Then
-                Dim p As Double = 1 - Math.Exp(-ms * 1000000.0 / cell.Tau0 * Math.Exp(-cell.Delta * (1 - h) ^ 2))
-                mean += survive * p * (oe - cell.Hoff)
-                survive *= 1 - p
-            End If
-        Loop
-    End Function
 
     <Fact>
     Public Sub FieldWriteProbabilityFitsTheSharrockLawOfTheCellsSwitchingFieldsThroughItsForm()
@@ -151,18 +152,17 @@ Public Class LinkedTests
     End Sub
 
     <Fact>
-    Public Sub FieldWriteProbabilityRunsShortDelaysInSoftwareModeWhereTheFieldBeyondHcSwitches()
+    Public Sub FieldWriteProbabilityRunsShortDelaysInSoftwareModeWhereEachFieldActsForTheTimeItIsHeld()
         Dim fw As STTRam.clsFieldWriteProb = Test("Field Write Probability")
         SetParams(Test("H-Transfer"), "Sweep From (Oe)=-150", "Sweep To (Oe)=150", "Sweep Inc (Oe)=1")
         ' Below 12 µs per point the capture timing rounds to nothing: the sub-test steps the field
-        ' itself, and each point switches the cell only beyond ±Hc+Hoff.
+        ' itself, and each field acts on the cell for at least the delay (and the stepping's own
+        ' time, here taken below 1 s), short of ±Hc+Hoff.
         SetParams(fw, "H-Transfer Test=1", "Discrete=True", "DiscreteString=0.005;0.01", "CurveFitSelection=Linear (ax+b)")
         Quasi97.TestShell.RunTestNET(fw)
 
-        Dim hl As Double = Math.Floor(cell.Hc + cell.Hoff) + 1, hh As Double = Math.Ceiling(-cell.Hc + cell.Hoff) - 1
         Dim r = fw.colResults(0)
-        Assert.Equal({CSng((hl - hh) / 2), CSng((hl - hh) / 2)}, r.GetDataColumn(2))
-        Assert.Equal({CSng(-hh), CSng(hl)}, {r.GetDataColumn(3)(0), r.GetDataColumn(4)(0)}.OrderBy(Function(x) x))
+        Assert.All(r.GetDataColumn(2), Sub(hc) Assert.InRange(hc, MeanSwitchingField(-150, 1, 1000) - 2, MeanSwitchingField(-150, 1, 0.005) + 2))
         Assert.False(CType(Test("H-Transfer"), STTRam.clsHTransfer).RunTransferInSoftwareMode)
     End Sub
 
@@ -173,16 +173,17 @@ Public Class LinkedTests
         SetParams(scan, "Field Sweep List=-200;200;100", "Pulse Sweep List=-600;600;400", "Pulse Width (us)=10")
         Quasi97.TestShell.RunTestNET(scan)
 
-        ' At each point: the field sets the cell beyond ±Hc+Hoff, then the pulse (±600 mV switches
-        ' it for certain, ±200 mV with a hazard below 1e-8). The first field sets it low.
+        ' At each point the field is set, the pulse given (±600 mV switches the cell for certain,
+        ' ±200 mV with a hazard below 1e-8) and the cell read in the field, which, held 1 µs or more,
+        ' sets it beyond ±Hc+Hoff or where its hazard passes 20. The first field sets it low.
         Dim high As Boolean = False
         Dim r = scan.colResults(0)
         Dim expected As New List(Of Single)
         For Each mV In {-600, -200, 200, 600}
             For Each oe In {-200, -100, 0, 100, 200}
-                If oe > cell.Hc + cell.Hoff Then high = True
-                If oe < -cell.Hc + cell.Hoff Then high = False
                 If Hazard(mV, 10000) > 20 Then high = mV > 0
+                Dim h As Double = (oe - cell.Hoff) / cell.Hc
+                If Math.Abs(h) >= 1 OrElse 1000 / cell.Tau0 * Math.Exp(-cell.Delta * (1 - Math.Abs(h)) ^ 2) > 20 Then high = h > 0
                 expected.Add(CSng(If(high, cell.Rhigh, cell.Rlow)))
             Next
         Next

@@ -135,13 +135,19 @@ Public Class MeasurementTests
     End Sub
 
     <Fact>
-    Public Sub HTransferInSoftwareModeStepsTheFieldAndGivesTheSameLoop()
+    Public Sub HTransferInSoftwareModeHoldsEachFieldItsDelayAndTheCellSwitchesByTheLawOfThatHold()
         Dim ht As STTRam.clsHTransfer = Test("H-Transfer")
         SetParams(ht, "Sweep From (Oe)=-200", "Sweep Inc (Oe)=5")
         ht.RunTransferInSoftwareMode = True
+        ht.TransferDelayTimems = 5
         Quasi97.TestShell.RunTestNET(ht)
 
-        AssertLoop(ht.colResults(0), 1, 200, 5, 0.001)
+        ' Each field acts on the cell for the 5 ms it is held: the loop closes well short of ±Hc+Hoff.
+        Dim r = ht.colResults(0)
+        AssertNear(MeanSwitchingField(-200, 5, 5), Cycle(r, "Hc (Oe)", 1), 5)
+        AssertNear(cell.Hoff, Cycle(r, "Hoffs (Oe)", 1), 5)
+        AssertNear(cell.Rlow, Cycle(r, "Rl (Ohm)", 1), 0.001 * cell.Rlow)
+        AssertNear(cell.Rhigh, Cycle(r, "Rh (Ohm)", 1), 0.001 * cell.Rhigh)
     End Sub
 
     <Fact>

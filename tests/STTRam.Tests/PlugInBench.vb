@@ -79,6 +79,24 @@ Public MustInherit Class PlugInBench
         GetType(Control).GetMethod("On" & leaveEvent, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>
+    ''' The mean switching field (from Hoff) of a staircase sweep from far below by stepOe, each
+    ''' point held ms, as the cell's law gives it.
+    ''' </summary>
+    Protected Function MeanSwitchingField(ByVal fromOe As Double, ByVal stepOe As Double, ByVal ms As Double) As Double
+        Dim survive As Double = 1, mean As Double = 0, oe As Double = fromOe
+        Do
+            oe += stepOe
+            Dim h As Double = (oe - cell.Hoff) / cell.Hc
+            If h >= 1 Then Return mean + survive * (oe - cell.Hoff)
+            If h > 0 Then
+                Dim p As Double = 1 - Math.Exp(-ms * 1000000.0 / cell.Tau0 * Math.Exp(-cell.Delta * (1 - h) ^ 2))
+                mean += survive * p * (oe - cell.Hoff)
+                survive *= 1 - p
+            End If
+        Loop
+    End Function
+
     ''' <summary>-ln(1 - P) of mV held for ns on the cell.</summary>
     Protected Function Hazard(ByVal mV As Double, ByVal ns As Double) As Double
         Return ns / cell.Tau0 * Math.Exp(-cell.Delta * (1 - Math.Abs(mV) / cell.Vc))

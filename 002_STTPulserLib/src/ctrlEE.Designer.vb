@@ -93,7 +93,7 @@ Partial Class ctrlEE
         Me.grdEEPROM.Location = New System.Drawing.Point(6, 37)
         Me.grdEEPROM.Name = "grdEEPROM"
         Me.grdEEPROM.RowHeadersVisible = False
-        Me.grdEEPROM.RowTemplate.Height = 16
+        Me.grdEEPROM.RowTemplate.Height = 18
         Me.grdEEPROM.RowTemplate.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
         Me.grdEEPROM.Size = New System.Drawing.Size(294, 356)
         Me.grdEEPROM.TabIndex = 30

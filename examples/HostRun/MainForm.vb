@@ -1,4 +1,5 @@
-' HostRun's window: the tester's hardware options with their Diagnostics and User menu, and beside
+' HostRun's window: the tester's hardware options with their Diagnostics and User menu (and the
+' physical act a calibration asks for: "Cell in socket", the simulated tester's LoadConnected), beside
 ' them the tests (with their icons) and the peripherals the add-ins registered. Opening a test shows
 ' the form registered for it (the host creates it and calls RunTimeInit with the test) in a window
 ' with Run; opening a peripheral calls the method it registered and shows the parameters it made
@@ -25,6 +26,9 @@ Public Class MainForm
         Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True}
         buttons.Controls.Add(NewButton("Diagnostics", Sub(h) h.ShowDiagnostics()))
         buttons.Controls.Add(NewButton("User menu", Sub(h) h.ShowUserMenu()))
+        Dim chkCell As New CheckBox With {.Name = "chkCellInSocket", .Text = "Cell in socket", .AutoSize = True, .Checked = Qst.Tester.LoadConnected}
+        AddHandler chkCell.CheckedChanged, Sub() Qst.Tester.LoadConnected = chkCell.Checked
+        buttons.Controls.Add(chkCell)
         Dim grpOptions As New GroupBox With {.Text = "Hardware options", .Dock = DockStyle.Fill}
         grpOptions.Controls.Add(lstOptions)
         grpOptions.Controls.Add(buttons)

@@ -22,6 +22,16 @@ Public Class EepromPanelTests
             Assert.Equal("7", spi.EEGetReadField(11))
             Assert.Equal(1S, spi.Initialized) ' its CRC checks
             Assert.Equal("Read EEPROM - OK", diag.lstStatus.Items(0))
+            ' The grid shows the field's name and the value read: text (dark pixels) in both cells.
+            Dim grd As DataGridView = diag.ee.grdEEPROM
+            Using shown As New Bitmap(grd.Width, grd.Height)
+                grd.DrawToBitmap(shown, New Rectangle(Point.Empty, grd.Size))
+                For Each col In {0, 2}
+                    Dim cell As Rectangle = grd.GetCellDisplayRectangle(col, 11, False)
+                    Assert.Contains(Enumerable.Range(cell.Left + 2, cell.Width - 4).SelectMany(Function(x) Enumerable.Range(cell.Top + 2, cell.Height - 4).Select(Function(y) shown.GetPixel(x, y))),
+                                    Function(c) CInt(c.R) + c.G + c.B < 200)
+                Next
+            End Using
         Finally
             diag.Close()
         End Try

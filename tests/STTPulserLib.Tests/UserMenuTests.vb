@@ -56,18 +56,28 @@ Public Class UserMenuTests
     End Sub
 
     <Fact>
-    Public Sub VDepCalibrationWithTheLoadDisconnectedFindsTheOpampCoefficient()
+    Public Sub VDepCalibrationWithTheCellTakenOutInTheStartsWindowFindsTheOpampCoefficient()
         Dim qst = NewTester()
+        ' The start's window (examples/HostRun) over this tester, with its "Cell in socket" box.
+        GetType(HostRun.MainForm).Assembly.GetType("HostRun.Program").GetField("Qst").SetValue(Nothing, qst)
+        Dim start As New HostRun.MainForm
+        start.Show()
         Dim menu As frmSTTRAMCTRL = UserMenu(qst)
+        Dim cellInSocket = CType(start.Controls.Find("chkCellInSocket", True).Single(), CheckBox)
         Try
-            qst.Tester.LoadConnected = False ' as the calibration asks
+            cellInSocket.Checked = False ' as the calibration asks
             Press(menu.cmdCalVDep)
             Dim pulser As clsPulser = OptionOf(qst, 0).Hardware
             Assert.Equal("VDep = 0.002000", menu.lstCalibrateQSTVOffset.Items(0))
             Assert.Equal(qst.Tester.Boards(0).VDep(0), pulser.OpampVDepCoef, 6)
             Assert.Equal(qst.Tester.Boards(0).SenseOffset(0), pulser.QstBOffset, 3)
+            ' Back in the socket, the calibration measures the cell again.
+            cellInSocket.Checked = True
+            Press(menu.cmdCalVDep)
+            Assert.NotEqual("VDep = 0.002000", menu.lstCalibrateQSTVOffset.Items(0))
         Finally
             menu.Close()
+            start.Close()
         End Try
     End Sub
 

@@ -83,7 +83,7 @@ Public Class SimTester
     ''' call; every access to the tester calls it first.
     ''' </summary>
     Friend Sub Settle()
-        Cell.Hold(Enumerable.Range(0, Boards.Count).Select(AddressOf Bias).OrderBy(Function(v) Math.Abs(v)).Last())
+        Cell.Hold(Enumerable.Range(0, Boards.Count).Select(AddressOf Bias).OrderBy(Function(v) Math.Abs(v)).Last(), host.GetField())
     End Sub
 
     Private Function Read(ByVal dev As Integer, ByVal addr As Integer, ByVal flags As Integer) As Integer
@@ -116,8 +116,6 @@ Public Class MTJCell
     Private budget As Double
     Private ReadOnly clock As Stopwatch = Stopwatch.StartNew()
     Private lastNs As Double
-    ''' <summary>The field (Oe) on the cell, which Hold keeps acting over the real time it is held.</summary>
-    Private fieldOe As Double
     ''' <summary>True during the fast sweep's capture, whose points hold their field for the capture time, not the real time.</summary>
     Friend Sweeping As Boolean
 
@@ -135,7 +133,6 @@ Public Class MTJCell
 
     ''' <summary>A field (Oe) on the cell. A field sweep is a loop of this with readings between.</summary>
     Public Sub ApplyField(ByVal oe As Double)
-        fieldOe = oe
         If oe > Hc + Hoff Then High = True
         If oe < -Hc + Hoff Then High = False
     End Sub
@@ -166,11 +163,11 @@ Public Class MTJCell
         Return True
     End Function
 
-    ''' <summary>The bias mV and the field held since the last call.</summary>
-    Friend Sub Hold(ByVal mV As Double)
+    ''' <summary>The bias mV and the field oe (Oe) held since the last call.</summary>
+    Friend Sub Hold(ByVal mV As Double, ByVal oe As Double)
         Dim now As Double = clock.Elapsed.TotalMilliseconds * 1000000.0
         Pulse(mV, now - lastNs)
-        If Not Sweeping Then HoldField(fieldOe, now - lastNs)
+        If Not Sweeping Then HoldField(oe, now - lastNs)
         lastNs = now
     End Sub
 End Class

@@ -15,7 +15,6 @@ Public Sub LMNoLinearFit(ByRef x() As Double, ByRef y() As Double, ByRef c() As 
     Dim Mcoef(,) As Double = Nothing
     Dim Delta() As Double
     Dim Det As Double
-    Dim ChiRatio As Double
     Dim difChi2 As Double
     Dim locc() As Double
     Dim eps As Double
@@ -42,14 +41,10 @@ Public Sub LMNoLinearFit(ByRef x() As Double, ByRef y() As Double, ByRef c() As 
             locc(j) = c(j) + Delta(j)
         Next j
         ch2 = chi2(x, y, locc)
-        ' When ch2 is effectively zero, ChiRatio keeps its previous value, which starts at 0 and
-        ' so accepts the step.
-        If ch2 > eps Then ChiRatio = ch2 / O1
         difChi2 = ch2 - O1
         If ch2 > eps Then difChi2 = difChi2 / ch2
-        ' A step is rejected only if chi2 grows more than tenfold; smaller rises are still
-        ' accepted.
-        If ChiRatio > 10.0# Then
+        ' A step is rejected if chi2 grows; otherwise it is accepted.
+        If ch2 > O1 Then
             lambda = lambda * Lambdac 'increase lambda
         Else 'chi2 was reduced
             ' A relative change below 0.1% counts toward the convergence limit Ident.

@@ -20,8 +20,8 @@ Public Sub tm(ByRef n As Short, ByRef Mc(,) As Double)
     For j = 1 To n
         Call Pivot(j, n, Mc)
         For i = j + 1 To n
-            ' A zero pivot stops elimination, leaving the remaining rows unreduced.
-            If Mc(j, j) = 0.0# Then Exit Sub
+            ' A zero pivot skips this column, and elimination continues with the next one.
+            If Mc(j, j) = 0.0# Then Exit For
             m(i, j) = Mc(i, j) / Mc(j, j)
             Mc(i, j) = 0
             For k = j + 1 To n + 1

@@ -162,11 +162,10 @@ Module modMain
     End Function
     ''' <summary>
     ''' Variance of the fitted values divided by variance of the data, over one-based arrays. For
-    ''' example, y = 1,2,3 with fit = 1,2,3 gives 2/2 = 1. Constant y makes Denom zero, and i being
-    ''' Int16 limits this to 32767 points.
+    ''' example, y = 1,2,3 with fit = 1,2,3 gives 2/2 = 1. Constant y makes Denom zero.
     ''' </summary>
     Public Function CalcRSquared(ByRef YdblData() As Double, ByRef FittedYData() As Double) As Double
-        Dim i As Int16
+        Dim i As Integer
         Dim Num As Double
         Dim Denom As Double
         Dim yfitMean As Double

@@ -300,7 +300,7 @@ Imports System.Runtime.InteropServices
                     EEImg.Rows.Item(EERow).Item(1) = Left(EEImg.Rows.Item(EERow).Item(1).ToString, 8)
                 End If
                 If EERow <> Me.CRCField Then
-                    rawstring &= EEImg.Rows.Item(EERow).Item(1).ToString
+                    rawstring &= Left(EEImg.Rows.Item(EERow).Item(1).ToString, EEFIELDWIDTH)
                 End If
             Next
             CRC = CalcCRC(rawstring, Len(rawstring), CRCPoly)
@@ -449,7 +449,7 @@ Imports System.Runtime.InteropServices
             ' Reads rows past the known ones one at a time at address Row * 8. A row that is
             ' neither all 0xFF nor all 0x00 is added under the name "[n]". The loop stops at the
             ' first blank row or once Row reaches 32.
-            Do
+            Do Until inString = STRING255 Or inString = STRING0 Or Row >= 32
                 ctr = Row * 8
                 XFRBuffIDX = 0
                 ReDim XFRBuff(15)
@@ -472,7 +472,7 @@ Imports System.Runtime.InteropServices
                 End If
                 Row += 1
 
-            Loop Until inString = STRING255 Or inString = STRING0 Or Row >= 32
+            Loop
 
             RetData = 1
         Catch ex As Exception
@@ -828,13 +828,15 @@ Imports System.Runtime.InteropServices
 
         Catch ex As Exception
             ExceptionHandler(ex, errModID, "EEI2CReceive")
+            EECRCValidate()
+            Return 0
         End Try
 
 
 ExitI2CReceive:
         'CheckCRC
         EECRCValidate() 'return value set directly
-        ' Returns 1 even after an exception, because the handler falls through to the CRC check.
+        ' Reached after a complete or stopped read; an exception returns 0 from the handler.
         Return 1
     End Function
 
@@ -898,9 +900,9 @@ ExitI2CReceive:
             Next
         Catch ex As Exception
             ExceptionHandler(ex, errModID, "EEI2CSend")
+            Return 0
         End Try
-        ' Also reached after an exception; only a missing interface or a missing acknowledge
-        ' returns 0.
+        ' A missing interface, a missing acknowledge or an exception returns 0.
         Return 1
     End Function
 

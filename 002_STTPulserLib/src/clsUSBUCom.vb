@@ -94,19 +94,22 @@ Public Class clsUSBUCom
         Dim iDev As Short
         Dim VendorID As UInt32, ProductID As UInt32
         Dim bRet As Boolean
+        Dim hDev As UInt32
 
         ' Slot 0 stays unused and matches start at index 1. 101 slots cover all 32 probed names.
         ReDim strAr(100)
 
         For iDev = 0 To MAX_USB_DEV_NUMBER - 1
             strName = "Ezusb-" & CStr(iDev)
-            hDriver = OpenDriver(strName)
+            hDev = OpenDriver(strName)
             ' GetPtr returning INVALID_HANDLE means that name did not open. Only opened devices
             ' are queried and then closed.
-            If GetPtr(hDriver) <> INVALID_HANDLE Then
-                mvarPresent = True
-                bRet = GetDevDescr(hDriver, VendorID, ProductID)
-                If Not bRet Then Err.Raise(1000, , "Could not get USB Device Descriptor")
+            If GetPtr(hDev) <> INVALID_HANDLE Then
+                bRet = GetDevDescr(hDev, VendorID, ProductID)
+                If Not bRet Then
+                    CloseUSBHandle(hDev)
+                    Err.Raise(1000, , "Could not get USB Device Descriptor")
+                End If
 
                 ' Only devices with this vendor and product ID are listed. Other opened devices
                 ' are skipped.
@@ -114,7 +117,7 @@ Public Class clsUSBUCom
                     Index = Index + 1
                     strAr(Index) = strName
                 End If
-                CloseUSBHandle(hDriver)
+                CloseUSBHandle(hDev)
             End If
 
         Next
@@ -155,6 +158,7 @@ Public Class clsUSBUCom
                 mvarPresent = True
             Else
                 CloseUSBHandle(hDriver)
+                mvarPresent = False
             End If
         Catch ex As Exception
             gUserMsgBox(ErrModID + "Initialize " + ex.Message, MsgBoxStyle.OkOnly, "STTPulser")

@@ -53,9 +53,9 @@ Public Class ctrlEE
                             xmlX.WriteLine("<Field>")
                             ' Columns 0, 1 and 2 of EEImg are taken to be name, write value and
                             ' read value.
-                            xmlX.WriteLine("<Name>" & .EEImg.Rows.Item(j).Item(0).ToString & "</Name>")
-                            xmlX.WriteLine("<Write>" & .EEImg.Rows.Item(j).Item(1).ToString & "</Write>")
-                            xmlX.WriteLine("<Read>" & .EEImg.Rows.Item(j).Item(2).ToString & "</Read>")
+                            xmlX.WriteLine("<Name>" & System.Security.SecurityElement.Escape(.EEImg.Rows.Item(j).Item(0).ToString) & "</Name>")
+                            xmlX.WriteLine("<Write>" & System.Security.SecurityElement.Escape(.EEImg.Rows.Item(j).Item(1).ToString) & "</Write>")
+                            xmlX.WriteLine("<Read>" & System.Security.SecurityElement.Escape(.EEImg.Rows.Item(j).Item(2).ToString) & "</Read>")
                             xmlX.WriteLine("</Field>")
                         Next
 
@@ -81,11 +81,11 @@ Public Class ctrlEE
 
             ColEEPROMS.Item(cmbEEPROM.SelectedIndex).BackUPEEPROM()
 
-            cmdEEBackup.Enabled = True
         Catch ex As Exception
 
             ExceptionHandler(ex, errModID, "cmdEEBackup")
         End Try
+        cmdEEBackup.Enabled = True
     End Sub
 
     Private Sub cmdEraseEE_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdEraseEE.Click
@@ -102,12 +102,12 @@ Public Class ctrlEE
                 btnEERead_Click(btnEERead, New System.EventArgs)
             End If
 
-            cmdEraseEE.Enabled = True
         Catch ex As Exception
 
 
             ExceptionHandler(ex, errModID, "cmeEraseEE")
         End Try
+        cmdEraseEE.Enabled = True
     End Sub
 
     Private Sub cmbEEPROM_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbEEPROM.SelectedIndexChanged
@@ -128,6 +128,7 @@ Public Class ctrlEE
 
     Private Sub btnEEWrite_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnEEWrite.Click
         Dim bOldReadFromFile As Boolean
+        Dim bGotOldReadFromFile As Boolean
 
         Try
             btnEEWrite.Enabled = False
@@ -135,6 +136,7 @@ Public Class ctrlEE
             Cursor.Current = Cursors.WaitCursor
 
             bOldReadFromFile = ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReadFromFile
+            bGotOldReadFromFile = True
 
             ' The File box forces EEReadFromFile on for this one send, and the saved flag is put
             ' back afterwards. When the box is clear, the chip's own setting is used unchanged.
@@ -154,6 +156,7 @@ Public Class ctrlEE
             'grid is bound to a dataset so any updates were already put in EEImg
             DGVRebind(Me.grdEEPROM)
         Catch ex As Exception
+            If bGotOldReadFromFile AndAlso chkEEFile.CheckState <> CheckState.Unchecked Then ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReadFromFile = bOldReadFromFile
 
 
             ExceptionHandler(ex, errModID, "btnEEWrite:Click")
@@ -172,6 +175,7 @@ Public Class ctrlEE
 
     Private Sub btnEERead_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnEERead.Click
         Dim bOldReadFromFile As Boolean
+        Dim bGotOldReadFromFile As Boolean
 
         Try
             Cursor.Current = Cursors.WaitCursor
@@ -179,6 +183,7 @@ Public Class ctrlEE
             btnEEWrite.Enabled = False
             ' The flag is restored after the read whether or not the File box was checked.
             bOldReadFromFile = ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReadFromFile
+            bGotOldReadFromFile = True
             If chkEEFile.CheckState <> CheckState.Unchecked Then ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReadFromFile = True
 
             If ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReceive <> 0 Then
@@ -191,6 +196,7 @@ Public Class ctrlEE
 
             DGVRebind(Me.grdEEPROM)
         Catch ex As Exception
+            If bGotOldReadFromFile Then ColEEPROMS.Item(cmbEEPROM.SelectedIndex).EEReadFromFile = bOldReadFromFile
             ExceptionHandler(ex, errModID, "Click")
         End Try
         Cursor.Current = Cursors.Default

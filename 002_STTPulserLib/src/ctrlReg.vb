@@ -136,9 +136,10 @@ Partial Public Class ctrlReg
                 End If
             Next
             DGVRebind(grdFECtlReg)
-            cmdRegisterRefresh.Enabled = True
         Catch ex As Exception
             ExceptionHandler(ex, errModID, "cmdRegisterRefresh")
+        Finally
+            cmdRegisterRefresh.Enabled = True
         End Try
     End Sub
 
@@ -205,7 +206,8 @@ Partial Public Class ctrlReg
                 Cmd.Parameters.AddWithValue("@Rev", CStr(Chr(B)))
                 Reader = Cmd.ExecuteReader()
                 B -= 1S
-            Loop While (Not Reader.HasRows) And B >= Asc("A")
+                If (Not Reader.HasRows) And B >= Asc("A") Then Reader.Close()
+            Loop While Reader.IsClosed
             cmbRegisterSelect.Items.Clear()                'INIT for proper addresses
             ' Room for up to 1001 registers, trimmed to the real count below. Both arrays are
             ' indexed by combo position.
@@ -230,6 +232,7 @@ Partial Public Class ctrlReg
                 ReDim ADDRCROSSREF(0)
             End If
             ReDim Preserve Addresses(UBound(ADDRCROSSREF))
+            Reader.Close()
             cmbRegisterSelect.SelectedIndex = 0
             Return
         Catch ex As Exception

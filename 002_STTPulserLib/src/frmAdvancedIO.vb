@@ -239,6 +239,7 @@ Partial Friend Class frmAdvancedIO
             Next counter
             InstructionsChanged = False
         Catch ex As Exception
+            WriteIOInstructions = 1
             ExceptionHandler(ex, errModID, errModN)
         End Try
 
@@ -278,6 +279,7 @@ Partial Friend Class frmAdvancedIO
     End Sub
 
     Private Sub flst_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles flst.SelectedIndexChanged
+        If flst.SelectedItem Is Nothing Then Exit Sub
         ' CHECKS IF NEW FILE HAS BEEN OPENED --------------------------------------------
         If InstructionsChanged Then
             If MsgBox("The changes you made to the instructions will be lost. Click OK to continue", MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
@@ -319,6 +321,7 @@ Partial Friend Class frmAdvancedIO
 
         Dim errModN = "ReadIOInstructions"
         Dim purse() As String
+        Dim tmpList As New System.Collections.Generic.List(Of IOinstruction)
 
 
         Try
@@ -326,10 +329,9 @@ Partial Friend Class frmAdvancedIO
             FileOpen(Fnum, filename, OpenMode.Input)
 
             NumLines = -1 ' Begin as -1 due to post increment
-            IOInstrList.Clear()
             Do While Not EOF(Fnum)
                 ln = LineInput(Fnum)
-                IOInstrList.Add(New IOinstruction)
+                tmpList.Add(New IOinstruction)
                 NumLines = NumLines + 1
             Loop
             FileClose(Fnum)
@@ -338,9 +340,9 @@ Partial Friend Class frmAdvancedIO
 
             ' This is the second pass over the file. The first pass counted the lines and added
             ' one default row per line, so each line here fills the row with the same index.
-            For counter = 0 To IOInstrList.Count - 1
+            For counter = 0 To tmpList.Count - 1
                 ln = LineInput(Fnum)
-                purse = ln.Split(","c)
+                purse = ln.Split(New Char() {","c}, 5)
 
                 ' File integrity check
                 If UBound(purse, 1) < 4 Then
@@ -348,12 +350,17 @@ Partial Friend Class frmAdvancedIO
                     ReadIOInstr = 1
                     Exit Function
                 End If
-                IOInstrList(counter).Addr = CUShort(purse(0))
-                IOInstrList(counter).RnW = CBool(purse(1))
-                IOInstrList(counter).Burst = CBool(purse(2))
-                IOInstrList(counter).Value = CShort(purse(3))
-                IOInstrList(counter).Comment = purse(4)
+                tmpList(counter).Addr = CUShort(purse(0))
+                tmpList(counter).RnW = CBool(purse(1))
+                tmpList(counter).Burst = CBool(purse(2))
+                tmpList(counter).Value = CShort(purse(3))
+                tmpList(counter).Comment = purse(4)
             Next counter
+
+            IOInstrList.Clear()
+            For Each item As IOinstruction In tmpList
+                IOInstrList.Add(item)
+            Next
 
             ReadIOInstr = 0
 

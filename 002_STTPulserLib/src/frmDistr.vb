@@ -9,7 +9,7 @@ Friend Class frmDistr
 
     Private Colors() As System.Drawing.Color
     Private MinVal, MaxVal, Sum As Single
-    Private SamplesCollected As Short
+    Private SamplesCollected As Integer
 
     Private YSamples() As Single
 
@@ -72,7 +72,7 @@ Friend Class frmDistr
         If v > MaxVal Then MaxVal = v
 
         Sum = Sum + v
-        ' SamplesCollected is a Short, so the 32768th sample without a reset raises an overflow.
+        ' SamplesCollected is an Integer, so long runs without a reset keep counting.
         SamplesCollected = SamplesCollected + 1
 
         ReDim Preserve YSamples(SamplesCollected - 1)

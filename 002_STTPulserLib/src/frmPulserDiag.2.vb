@@ -205,6 +205,7 @@ Partial Friend Class frmPulserDiag
 
         ' Opened modeless on the same Root interface, so both windows can drive the device at
         ' once.
+        If DeviceObj Is Nothing Then Exit Sub
         Dim f As New frmAdvancedIO
         f.Intrf = DeviceObj.Root
         f.Show()

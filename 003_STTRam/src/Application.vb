@@ -141,7 +141,7 @@ Public Class Application
 
     Public Sub Initialize2(ByRef qs As Quasi97.Application)
 
-        Dim gsSaveSkipAutoLoGain As Short
+        Dim gsSaveSkipAutoLoGain As Short = DUTINTERFMODE.NORMALUNGND
 
         Try
 
@@ -434,7 +434,7 @@ Public Class Application
             If Not STTOpt(i) Is Nothing Then
                 If srcobj Is STTOpt(i).GetHandle Then
                     If v Then
-                        Pulsers(i) = Nothing
+                        If i <= UBound(Pulsers) Then Pulsers(i) = Nothing
                     Else
                         ' Rebuilds every pulser slot and notifier, not only slot i.
                         InitPulsers()
@@ -480,11 +480,8 @@ Public Class Application
                         ' Undoes the SkipProbeCardRead = True set during initialization.
                         qst.Barx2G3Parameters.SkipProbeCardRead = False
                         qst.Barx2G3Parameters.SliderType = 0
+                        qst.QSTHardware.SkipAutoLoGainCal = gSavedSkipAutoLowGainCal
                     End If
-                    QPSSplit = Nothing
-                    ReDim STTOpt(0)
-                    QSplitOpt = Nothing
-                    qst.QSTHardware.SkipAutoLoGainCal = gSavedSkipAutoLowGainCal
 
                     For i As Short = 0 To UBound(STTOpt)
                         If Not (STTOpt(i) Is Nothing) Then
@@ -496,6 +493,9 @@ Public Class Application
                     If Not QSplitOpt Is Nothing Then
                         RemoveMSGTransf(QSplitOpt.GetHandle)
                     End If
+                    QPSSplit = Nothing
+                    ReDim STTOpt(0)
+                    QSplitOpt = Nothing
 
                     qst = Nothing
                 Catch ex As Exception

@@ -52,8 +52,8 @@ Public Class ChartOptions
             'the TestID parameter added above fills the single placeholder below
 
             cmd.CommandText = "INSERT INTO ChartControl (XOn,YOn,XMin,YMin,XMax,YMax,TestId,TestSetup)" & _
-                                " VALUES (" & xon.ToString & "," & yon.ToString & "," & xmin.ToString & "," & ymin.ToString & _
-                                "," & xmax.ToString & "," & ymax.ToString & ",?," & SetupNum.ToString & ")"
+                                " VALUES (" & xon.ToString & "," & yon.ToString & "," & xmin.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & ymin.ToString(System.Globalization.CultureInfo.InvariantCulture) & _
+                                "," & xmax.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & ymax.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",?," & SetupNum.ToString & ")"
 
             cmd.ExecuteNonQuery()
         Catch ex As Exception

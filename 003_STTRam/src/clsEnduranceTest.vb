@@ -158,6 +158,7 @@ Public Class clsEnduranceTest
         Dim tdx As Single
         Dim PlanarModeRememberMe As Single
         Dim LastFieldVal As Boolean
+        Dim StateSaved As Boolean = False
 
         Dim BiasTimer As New CStopWatchMM
         Dim VoltTimer As New CStopWatchMM
@@ -172,6 +173,7 @@ Public Class clsEnduranceTest
                 RunStress = NumofIter
                 Exit Try
             End If
+            StateSaved = True
 
             ' Test modes are saved because the stress switches the pulsers to XXTSS. Finally
             ' writes them back.
@@ -282,25 +284,27 @@ Public Class clsEnduranceTest
             ExceptionHandler("RunStress", ex, "clsEndurnace.vb")
 
         Finally
-            If LastFieldVal = False Then GVBiasMode(False)
+            If StateSaved Then
+                If LastFieldVal = False Then GVBiasMode(False)
 
-            'restore old max/min
-            If IsMultiPulsers Then
-                qst.QSTHardware.SetBias(0, ULimitsV(0))
-                qst.QSTHardware.SetBias(1, ULimitsV(1))
-                Pulsers(0).TestMode = LimDir(0)
-                Pulsers(1).TestMode = LimDir(1)
-            Else
-                qst.QSTHardware.SetBias(qst.QSTHardware.MRChannel, ULimitsV(0))
-                Pulsers(chan).TestMode = LimDir(0)
-            End If
+                'restore old max/min
+                If IsMultiPulsers Then
+                    qst.QSTHardware.SetBias(0, ULimitsV(0))
+                    qst.QSTHardware.SetBias(1, ULimitsV(1))
+                    Pulsers(0).TestMode = LimDir(0)
+                    Pulsers(1).TestMode = LimDir(1)
+                Else
+                    qst.QSTHardware.SetBias(qst.QSTHardware.MRChannel, ULimitsV(0))
+                    Pulsers(chan).TestMode = LimDir(0)
+                End If
 
-            GTimer.Wait(mvarPulseWidth / 1000)
-            If Not QPSSplit Is Nothing Then
-                'Qpssplit Present
-                QPSSplit.SetField(PlanarModeRememberMe)
-            Else
-                qst.QSTHardware.SetField(0, PlanarModeRememberMe)
+                GTimer.Wait(mvarPulseWidth / 1000)
+                If Not QPSSplit Is Nothing Then
+                    'Qpssplit Present
+                    QPSSplit.SetField(PlanarModeRememberMe)
+                Else
+                    qst.QSTHardware.SetField(0, PlanarModeRememberMe)
+                End If
             End If
             QSTStat = ""
             ' Assigned in Finally, so this value replaces the 0 set in the pulse branches and is
@@ -570,11 +574,21 @@ Public Class clsEnduranceTest
                             qst.OptionsParameters.LogPlots = False
                         End If
                         RunList.Add(FailOnParams(idx).eTest)
-                    Catch
+                    Catch ex As Exception
+                        qst.OptionsParameters.LogStatistics = False
+                        qst.OptionsParameters.LogRawResults = False
+                        qst.OptionsParameters.LogRawData = False
+                        qst.OptionsParameters.LogTransferRawData = False
+                        qst.OptionsParameters.LogPlots = False
+                        RunList.Add(FailOnParams(idx).eTest)
+                        ExceptionHandler("RunAllTests", ex, ERRModID)
                     End Try
 
                 End If      ' RunBefore
             Next            ' each failon 
+        Catch ex As Exception
+            ExceptionHandler("RunAllTests", ex, ERRModID)
+        Finally
             If FirstRun Then qst.OptionsParameters.AutoClearResults = False
 
             qst.OptionsParameters.LogStatistics = origStat
@@ -582,8 +596,6 @@ Public Class clsEnduranceTest
             qst.OptionsParameters.LogRawData = origraw
             qst.OptionsParameters.LogTransferRawData = origState
             qst.OptionsParameters.LogPlots = origPlot
-        Catch ex As Exception
-            ExceptionHandler("RunAllTests", ex, ERRModID)
         End Try
 
     End Sub
@@ -723,6 +735,7 @@ Public Class clsEnduranceTest
 
         Catch ex As Exception
             ExceptionHandler("CheckRecords ", ex, ERRModID)
+            If DBptr IsNot Nothing AndAlso DBptr.State <> ConnectionState.Closed Then DBptr.Close()
         End Try
         Return TestResults
     End Function
@@ -831,6 +844,7 @@ Public Class clsEnduranceTest
         Dim oleCB As OleDbCommandBuilder
 
         Dim test As TestShell
+        Dim AddedPlaceholder As Boolean = False
 
         If DBptr Is Nothing Then Exit Sub
         Try
@@ -857,8 +871,9 @@ Public Class clsEnduranceTest
 
 
             ' At least one row is always written, so the settings persist with no fail-on entries.
-            ' The added empty entry stays in the list.
-            If FailOnParams.Count = 0 Then FailOnParams.Add(New FailOnParam)
+            ' The added empty entry is removed from the list after the store.
+            AddedPlaceholder = FailOnParams.Count = 0
+            If AddedPlaceholder Then FailOnParams.Add(New FailOnParam)
             For idx As Integer = 0 To FailOnParams.Count - 1
                 dr = dt.NewRow
                 dr.Item("Setup") = Setup
@@ -903,6 +918,7 @@ Public Class clsEnduranceTest
         Catch ex As Exception
             ExceptionHandler("StoreParameters", ex, ERRModID)
         Finally
+            If AddedPlaceholder Then FailOnParams.Clear()
             If DBptr.State <> ConnectionState.Closed Then DBptr.Close()
         End Try
     End Sub

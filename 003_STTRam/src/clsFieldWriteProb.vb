@@ -284,73 +284,75 @@ Public Class clsFieldWriteProb
             qst.QSTHardware.SetRegBits(-32767, -1, tempbits)
 
 
-            Do Until iTemp > UBound(fTransferTime)
+            Try
+                Do Until iTemp > UBound(fTransferTime)
 
-                Dim patternResult As DataRow = ldata.Data.NewRow
+                    Dim patternResult As DataRow = ldata.Data.NewRow
 
-                source = fTransferTime(iTemp)
-                ' Rate is the H-Transfer sweep step divided by the delay in seconds. For example,
-                ' a step of 10 and a delay of 50 ms give 10 / 0.05 = 200, stored under "Rate
-                ' (Oe/s)".
-                patternResult(0) = hTransferTimeNS / (source / 1000)
-                patternResult(1) = source
+                    source = fTransferTime(iTemp)
+                    ' Rate is the H-Transfer sweep step divided by the delay in seconds. For example,
+                    ' a step of 10 and a delay of 50 ms give 10 / 0.05 = 200, stored under "Rate
+                    ' (Oe/s)".
+                    patternResult(0) = hTransferTimeNS / (source / 1000)
+                    patternResult(1) = source
 
-                ' A nonzero settle sends the delay through EE fields 16 and 27. A zero settle
-                ' makes the sub-test apply the delay itself in software mode.
-                Dim temp = CalculateOptimalADCSettle(avg, source) ' make adcSettle variable so that is becomes completely data-averaging
-                If temp Then
-                    qst.QSTHardware.MainEE.EESetField(16, Str(source))
-                    qst.QSTHardware.MainEE.EESetField(27, Str(temp))
-                Else
-                    FldWrtTestPtr.TransferDelayTimems = source
-                    FldWrtTestPtr.RunTransferInSoftwareMode = True
-                End If
-
-
-                Dim xrunTestPtr = CType(qst.QuasiParameters.TestListLegacy(testkey).TestPtr, clsQSTTestNET)
-                TestShell.RunTestNET(xrunTestPtr)
-
-                ' The delay and software mode are reset after every run, so the next point, or a
-                ' standalone H-Transfer run, does not inherit them.
-                FldWrtTestPtr.TransferDelayTimems = 0
-                FldWrtTestPtr.RunTransferInSoftwareMode = False
+                    ' A nonzero settle sends the delay through EE fields 16 and 27. A zero settle
+                    ' makes the sub-test apply the delay itself in software mode.
+                    Dim temp = CalculateOptimalADCSettle(avg, source) ' make adcSettle variable so that is becomes completely data-averaging
+                    If temp Then
+                        qst.QSTHardware.MainEE.EESetField(16, Str(source))
+                        qst.QSTHardware.MainEE.EESetField(27, Str(temp))
+                    Else
+                        FldWrtTestPtr.TransferDelayTimems = source
+                        FldWrtTestPtr.RunTransferInSoftwareMode = True
+                    End If
 
 
-                ' If the sub-test produced nothing, the sweep stops here. Fitting, grading and
-                ' logging are skipped.
-                If FldWrtTestPtr.colResults.Count < 1 Then
-                    QSTStat = "No results found in H-Transfer"
-                    Exit Sub
-                End If
+                    Dim xrunTestPtr = CType(qst.QuasiParameters.TestListLegacy(testkey).TestPtr, clsQSTTestNET)
+                    TestShell.RunTestNET(xrunTestPtr)
+
+                    ' The delay and software mode are reset after every run, so the next point, or a
+                    ' standalone H-Transfer run, does not inherit them.
+                    FldWrtTestPtr.TransferDelayTimems = 0
+                    FldWrtTestPtr.RunTransferInSoftwareMode = False
 
 
-                ' Magnitudes are stored, so switching fields of either polarity fit on the same
-                ' axis.
-                patternResult(2) = Math.Abs(Val(FldWrtTestPtr.colResults(0).GetResult(hTransferNV.hc)))
-
-                patternResult(3) = Math.Abs(Val(FldWrtTestPtr.colResults(0).GetResult(hTransferNV.hl)))
-
-                patternResult(4) = Math.Abs(Val(FldWrtTestPtr.colResults(0).GetResult(hTransferNV.hh)))
-
-                ' Progress reaches 1 at the last point.
-                QSTProgress(Me) = 1.0F * iTemp / UBound(fTransferTime)
-                ldata.Data.Rows.Add(patternResult)
-
-                RaiseNewDataAvailable(colResults.Count(), 2, CInt(iTemp), 0)
+                    ' If the sub-test produced nothing, the sweep stops here. Fitting, grading and
+                    ' logging are skipped.
+                    If FldWrtTestPtr.colResults.Count < 1 Then
+                        QSTStat = "No results found in H-Transfer"
+                        Exit Sub
+                    End If
 
 
-                ' Abort is checked after the row is added, so the point just measured is kept.
-                If AbortTest Then Exit Do
+                    ' Magnitudes are stored, so switching fields of either polarity fit on the same
+                    ' axis.
+                    patternResult(2) = Math.Abs(Val(FldWrtTestPtr.colResults(0).GetResult(hTransferNV.hc)))
 
-                iTemp = iTemp + 1
+                    patternResult(3) = Math.Abs(Val(FldWrtTestPtr.colResults(0).GetResult(hTransferNV.hl)))
 
-            Loop
+                    patternResult(4) = Math.Abs(Val(FldWrtTestPtr.colResults(0).GetResult(hTransferNV.hh)))
 
-            '   Restore modified pulse-shape info
-            qst.QSTHardware.MainEE.EESetField(16, Str(oldcpmr))
-            qst.QSTHardware.MainEE.EESetField(27, Str(oldcpap))
+                    ' Progress reaches 1 at the last point.
+                    QSTProgress(Me) = 1.0F * (iTemp + 1) / (UBound(fTransferTime) + 1)
+                    ldata.Data.Rows.Add(patternResult)
 
-            qst.QSTHardware.SetRegBits(-32767, -1, rbits)
+                    RaiseNewDataAvailable(colResults.Count(), 2, CInt(iTemp), 0)
+
+
+                    ' Abort is checked after the row is added, so the point just measured is kept.
+                    If AbortTest Then Exit Do
+
+                    iTemp = iTemp + 1
+
+                Loop
+            Finally
+                '   Restore modified pulse-shape info
+                qst.QSTHardware.MainEE.EESetField(16, Str(oldcpmr))
+                qst.QSTHardware.MainEE.EESetField(27, Str(oldcpap))
+
+                qst.QSTHardware.SetRegBits(-32767, -1, rbits)
+            End Try
 
 
             GetFitResults(ldata)
@@ -437,7 +439,8 @@ Public Class clsFieldWriteProb
                         rslt.AddResult(myNV.Fitb, Fita, otherfunction, True)
                         rslt.AddResult(myNV.Fitr, Fitr, otherfunction, True)
 
-                    Catch
+                    Catch ex As Exception
+                        ExceptionHandler("GetFitResults", ex, ERRModID)
                     End Try
 
                 Case FldWrtProbFitSelection.Sharrock
@@ -461,7 +464,8 @@ Public Class clsFieldWriteProb
                         rslt.AddResult(myNV.ho, System.Math.Round(coefficient(1), 5), otherfunction, True)
                         rslt.AddResult(myNV.alpha, System.Math.Round(coefficient(2), 5), otherfunction, True)
 
-                    Catch
+                    Catch ex As Exception
+                        ExceptionHandler("GetFitResults", ex, ERRModID)
                     End Try
                     ' Each fit has its own Try, so a failure in one leaves the other results in
                     ' place. Coefficients are re-seeded before every fit, so nothing carries over
@@ -478,7 +482,8 @@ Public Class clsFieldWriteProb
                         rslt.AddResult(myNV.Hominus, System.Math.Round(coefficient(1), 5), otherfunction, True)
                         rslt.AddResult(myNV.Alphaminus, System.Math.Round(coefficient(2), 5), otherfunction, True)
 
-                    Catch
+                    Catch ex As Exception
+                        ExceptionHandler("GetFitResults", ex, ERRModID)
                     End Try
                     Try
                         '   Retrieve regression results
@@ -493,7 +498,8 @@ Public Class clsFieldWriteProb
                         rslt.AddResult(myNV.HOPlus, System.Math.Round(coefficient(1), 5), otherfunction, True)
                         rslt.AddResult(myNV.AlphaPlus, System.Math.Round(coefficient(2), 5), otherfunction, True)
 
-                    Catch
+                    Catch ex As Exception
+                        ExceptionHandler("GetFitResults", ex, ERRModID)
                     End Try
             End Select
 

@@ -146,7 +146,7 @@ Public Class clsMTJRes
             alp.AllowNull = True
             colParameters.Add(alp)
             colParameters.Add(New clsTestParam("Field (Oe)", "Field", Me, Field.GetType, True, True))
-            colParameters.Add(New clsTestParam("Measure Gain", "MeasureGain", Me, Field.GetType))
+            colParameters.Add(New clsTestParam("Measure Gain", "MeasureGain", Me, MeasureGain.GetType))
             colParameters.Add(New clsTestParam("Bias Mode", "VBiasMode", Me, VBiasMode.GetType, , , , New clsTestParam.iValConverter(AddressOf BiasUnitLookup)))
             colParameters.Add(New clsTestParam("Channel", "Channel", Me, Channel.GetType, , , , New clsTestParam.iValConverter(AddressOf ChannelStr)))
 
@@ -540,6 +540,7 @@ Public Class clsMTJRes
 
         ''' New stuff
         Dim savedMux As Int16 = qst.Barx2G3Parameters.MuxAddr
+        Dim saveAC As Short = qst.QSTHardware.SkipAutoLoGainCal
         Try
             AbortTest = qst.QuasiParameters.AbortTest
             If qst.OptionsParameters.AutoClearResults Then ClearResults(True)
@@ -556,7 +557,6 @@ Public Class clsMTJRes
             End With
             colResults.Insert(0, CurrentResults)
 
-            Dim saveAC As Short = qst.QSTHardware.SkipAutoLoGainCal
             If QPSSplit IsNot Nothing Then
                 SaveField = QPSSplit.GetField
             Else
@@ -649,6 +649,7 @@ Public Class clsMTJRes
             qst.Barx2G3Parameters.MuxAddr = savedMux
             qst.Barx2G3Parameters.ResistanceGainSelect = saveResistanceGainSelect
             qst.Barx2G3Parameters.UseQSTADC = saveAdc
+            qst.QSTHardware.SkipAutoLoGainCal = saveAC
         End Try
     End Sub
 
@@ -703,6 +704,7 @@ Public Class clsMTJRes
             If dAdapt.Fill(temp) = 0 Then temp.Rows.Add()
             With temp.Rows(0)
                 .Item("Setup") = Setup
+                .Item("TestID") = Me.TestID
                 .Item("Bias") = NullableToDB(mvarBias)
                 .Item("Averages") = mvarAverages
                 .Item("Cycles") = mvarCycles

@@ -160,8 +160,8 @@ Public Class clsRVHScan
                     rslt.Data.Rows.Add()
                     rslt.Data.Rows(Idx)(0) = Val(ParseNext(LineBuf, DelimStr))
                     For I As Short = 1 To cycle
-                        rslt.Data.Rows(Idx)(cycle) = Val(ParseNext(LineBuf, DelimStr))
-                        rslt.Data.Rows(Idx)(cycle + 1) = Val(ParseNext(LineBuf, DelimStr))
+                        rslt.Data.Rows(Idx)(2 * I - 1) = Val(ParseNext(LineBuf, DelimStr))
+                        rslt.Data.Rows(Idx)(2 * I) = Val(ParseNext(LineBuf, DelimStr))
                     Next
 
                     Idx += 1
@@ -356,9 +356,10 @@ Public Class clsRVHScan
 
             CurChan = qst.QSTHardware.MRChannel
 
-            If Pulsers(CurChan).CurrentSenseMode Then
+            If Pulsers(CurChan).CurrentSenseMode And Channel = Application.Channels.RD Then
                 rconst(CurChan) = ActBias / (ActRes + PulserRout(CurChan))          'constant resistor
                 rconst(1 - CurChan) = ActBias / (ActRes + PulserRout(1 - CurChan))          'constant resistor
+                mrBias = ActBias                'constant resistor
             Else
                 mrBias = ActBias * ActRes       'constant current
                 rconst = {ActBias, ActBias}     'constant voltage
@@ -412,7 +413,7 @@ Public Class clsRVHScan
 
             DCOffset = DCIBefore(CurChan Mod 2)
 
-            CopyToRsltData(rslt, TotCnt, CurChan, ActBias, mrBias, cycle, DCOffset, PulserRout)
+            CopyToRsltData(rslt, TotCnt, CurChan, rconst(CurChan), mrBias, cycle, DCOffset, PulserRout)
 
         Catch ex As Exception
             ExceptionHandler("DoRunTransferSoftwareMode", ex, ERRModID)
@@ -1184,7 +1185,7 @@ Public Class clsRVHScan
             With DBDataTable.Rows(0)
                 .Item("Setup") = Setup
                 .Item("TestID") = TestID
-                .Item("VBias") = NullableToDB(mvarVmtj)
+                .Item("VBias") = mvarReadBias
                 .Item("BiasMode") = IIf(VBiasMode, 0, 1)
                 .Item("FieldSweepList") = mvarFieldSweepList
                 .Item("PulseSweepList") = mvarPulseSweepList
@@ -1425,10 +1426,9 @@ Public Class clsRVHScan
 
                 'the following line forces SweepFrom to be a multiple of Inc
                 mvarSweepFrom = (CLng(100 * Value) \ CLng(100 * mvarSweepInc)) * mvarSweepInc
+                If mvarSymmetrical Then mvarSweepTo = mvarSweepFrom * -1
                 GenerateTriangleWave(mvarSweepFrom, mvarSweepTo,
                                      mvarSweepInc, False, qst.QuasiParameters.GetFieldPolarity(qst.QuasiParameters.CurrentHead), VoltBuf)
-
-                If mvarSymmetrical Then mvarSweepTo = mvarSweepFrom * -1
 
             End If
         End Set
@@ -1841,7 +1841,7 @@ Public Class clsRVHScan
             End If
 
             For CycleIdx = 1 To mvarCycles
-                If AbortTest Then Exit Sub
+                If AbortTest Then Exit For
 
                 If StressOn Then
                     Stress.RunStress2(CType(3, clsStress.StressMode))
@@ -1925,6 +1925,8 @@ Public Class clsRVHScan
 
                 Dim MinSweep As Single = Math.Min(Math.Abs(mvarSweepFrom), Math.Abs(mvarSweepTo))
 
+                DoRunFastTransfer(rslt, CycleIdx, CShort(Setup), PulserRout, FileName)
+
                 ' With software field reverse, the two halves of rows are swapped in the column
                 ' given by the cycle number before analysis.
                 If qst.SystemParameters.SoftwareFieldReverse Then
@@ -1969,8 +1971,6 @@ Public Class clsRVHScan
             rslt.AddStressParameters(PreConditioning, PreConditioning.ID)
             rslt.AddStressParameters(Stress, Stress.ID)
 
-            If AbortTest Then Exit Sub
-
             If Not qst.QSTHardware.DualChanMode Then
                 ' Puts back the splitter axis, static field and angle, or the hardware field saved
                 ' before the run.
@@ -1986,6 +1986,8 @@ Public Class clsRVHScan
                     qst.QSTHardware.SetField(0, OldField)
                 End If
             End If
+
+            If AbortTest Then GoTo RestoreSettings
 
             If Not CurvePerCycle Then
                 ' Without per-cycle curves, the F and R columns of all cycles are averaged into
@@ -2022,6 +2024,7 @@ Public Class clsRVHScan
                 qst.QuasiParameters.LogResults2(Me, 0, 1, 1, True)
             End If
 
+RestoreSettings:
             If Not qst.QSTHardware.DualChanMode Then
                 If StressOn Then
                     Stress.RunStress2(CType(2, clsStress.StressMode))
@@ -2110,6 +2113,7 @@ Public Class clsRVHScan
         currMeasI = Pulsers(CurChan).CurrentSenseMode
 
         OldAutoLOGainCal = qst.Barx2G3Parameters.UseQSTADC
+        LoGainCalFlag = qst.QSTHardware.SkipAutoLoGainCal
         Try
             If qst.OptionsParameters.AutoClearResults Then ClearResults()
             qst.Normalization.GetAdaptParam2(TestID, Setup, "", 0)
@@ -2283,7 +2287,7 @@ Public Class clsRVHScan
                 Do While (CoolWatch.ElapsedTimems() < mvarMagnetCoolDownTime And Not AbortTest)
                     System.Windows.Forms.Application.DoEvents()
                 Loop
-                QSTProgress(Me) = (1.0F * Q2001Chan) / (UBound(PulseAmpBuf) * UBound(HValsBuf))
+                QSTProgress(Me) = (1.0F * (Q2001Chan + 1)) / ((UBound(PulseAmpBuf) + 1) * (UBound(HValsBuf) + 1))
             Next
 
             Q2001Chan += 1
@@ -2319,6 +2323,7 @@ Public Class clsRVHScan
             ' These restores are in Finally, so an exception mid-scan still returns bias mode,
             ' bias, field and ADC choice to their saved values.
             qst.Barx2G3Parameters.UseQSTADC = OldAutoLOGainCal
+            qst.QSTHardware.SkipAutoLoGainCal = LoGainCalFlag
 
             'restore the original bias values
 

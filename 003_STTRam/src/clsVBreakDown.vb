@@ -269,12 +269,12 @@ Public Class clsVBreakDown
                     If Increment = 0 Then Increment = 1
                     NumberofTests = 0
 
-                    ' The loop compares magnitudes against SweepTo plus half a step, so float
-                    ' rounding cannot drop the last point. Example: from 0 to 150 by 5 gives 0, 5,
-                    ' ... 150 (31 values), because 155 is not below 152.5. An end point that is
-                    ' not on the grid is overshot by less than half a step: from 1 to 150 by 5
-                    ' ends at 151.
-                    While Abs(mvarSweepFrom + Increment * NumberofTests) < Abs((mvarSweepTo + Increment * 0.5))
+                    ' The loop stops once a level lies half a step or more beyond SweepTo in the
+                    ' step direction, so float rounding cannot drop the last point. Example: from 0
+                    ' to 150 by 5 gives 0, 5, ... 150 (31 values), because 155 is not below 152.5.
+                    ' An end point that is not on the grid is overshot by less than half a step:
+                    ' from 1 to 150 by 5 ends at 151, and from 150 to 1 by 5 ends at 0.
+                    While (mvarSweepFrom + Increment * NumberofTests - mvarSweepTo) * Sign(Increment) < Abs(Increment) * 0.5
                         orgList.Add(mvarSweepFrom + Increment * NumberofTests)
                         If mvarAlternateBiasPolarity Then
                             ' With alternating polarity each level is followed by its negative,
@@ -424,6 +424,9 @@ Public Class clsVBreakDown
             If DBptr.State <> ConnectionState.Closed Then DBptr.Close()
         Catch ex As Exception
             ExceptionHandler("CheckRecords ", ex, ERRModID)
+        Finally
+            If rslt IsNot Nothing AndAlso Not rslt.IsClosed Then rslt.Close()
+            If DBptr IsNot Nothing AndAlso DBptr.State <> ConnectionState.Closed Then DBptr.Close()
         End Try
 
 
@@ -556,6 +559,7 @@ Public Class clsVBreakDown
     Public Overrides Sub StoreParameters()
 
         If DBptr Is Nothing Then Exit Sub
+        Dim AddedPlaceholder As Boolean = False
         Try
             DBptr.Open()
             Dim cmd0 As New OleDb.OleDbCommand("SELECT * FROM " & MyTableName & " WHERE Setup=" & Setup.ToString, DBptr)
@@ -577,8 +581,11 @@ Public Class clsVBreakDown
             Dim dr As DataRow
             da.Fill(dt)
             ' An empty list gets one default entry so the shared settings still have a row to be
-            ' written in. That entry stays in FailOnParams after the store.
-            If FailOnParams.Count = 0 Then FailOnParams.Add(New FailOnParam)
+            ' written in. That entry is removed from FailOnParams after the store.
+            If FailOnParams.Count = 0 Then
+                AddedPlaceholder = True
+                FailOnParams.Add(New FailOnParam)
+            End If
             For idx As Integer = 0 To FailOnParams.Count - 1
                 dr = dt.NewRow
                 dr("Setup") = Setup
@@ -625,6 +632,7 @@ Public Class clsVBreakDown
         Catch ex As Exception
             ExceptionHandler("StoreParameters", ex, ERRModID)
         Finally
+            If AddedPlaceholder Then FailOnParams.Clear()
             If DBptr.State <> ConnectionState.Closed Then DBptr.Close()
 
         End Try
@@ -698,6 +706,7 @@ Public Class clsVBreakDown
 
         End If
 
+        qst.QSTHardware.SetField(qst.QSTHardware.FieldChannel, oldfield)
         ' The return value is the stress voltage, so 0 means that no stress was applied.
         Return (dtime)
 
@@ -759,15 +768,14 @@ Public Class clsVBreakDown
     Private Sub RunAllTests(ByRef volt As Single, Optional ByVal FirstRun As Boolean = False)
 
         Dim ReportedTest As New List(Of String)
+        Dim LogStatistics As Boolean
+        Dim LogRawResults As Boolean
+        Dim LogRawData As Boolean
+        Dim LogTransferRawData As Boolean
+        Dim LogPlots As Boolean
 
 
         Try
-            Dim LogStatistics As Boolean
-            Dim LogRawResults As Boolean
-            Dim LogRawData As Boolean
-            Dim LogTransferRawData As Boolean
-            Dim LogPlots As Boolean
-
             Dim idx As Integer
             Dim rsltidx As Integer
             Dim max As Integer
@@ -847,14 +855,23 @@ Public Class clsVBreakDown
                             ReportedTest.Add(FailOnParams(idx).eTest)
 
 
-                        Catch
+                        Catch ex As Exception
+                            qst.OptionsParameters.LogStatistics = False
+                            qst.OptionsParameters.LogRawResults = False
+                            qst.OptionsParameters.LogRawData = False
+                            qst.OptionsParameters.LogTransferRawData = False
+                            qst.OptionsParameters.LogPlots = False
+                            ReportedTest.Add(FailOnParams(idx).eTest)
+                            ExceptionHandler("RunAllTests", ex, ERRModID)
                         End Try
                     End If
 
                 End If
             Next
 
-
+        Catch ex As Exception
+            ExceptionHandler("RunAllTests", ex, ERRModID)
+        Finally
             If FirstRun Then qst.OptionsParameters.AutoClearResults = False
 
             qst.OptionsParameters.LogStatistics = LogStatistics
@@ -862,9 +879,6 @@ Public Class clsVBreakDown
             qst.OptionsParameters.LogRawData = LogRawData
             qst.OptionsParameters.LogTransferRawData = LogTransferRawData
             qst.OptionsParameters.LogPlots = LogPlots
-
-        Catch ex As Exception
-            ExceptionHandler("RunAllTests", ex, ERRModID)
         End Try
     End Sub
 

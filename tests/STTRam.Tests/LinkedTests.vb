@@ -59,7 +59,7 @@ Public Class LinkedTests
     Public Sub VBreakdownStopsAtTheStressStepThatSwitchesTheCellAsItsFailOnTestSees()
         Dim vb As STTRam.clsVBreakDown = Test("V-Breakdown")
         Dim form = OpenWithResistanceFailOn("V-Breakdown", vb.FailOnParams, 10000, CSng((cell.Rhigh - cell.Rlow) / 2))
-        TypeInto(form, "txtResetField", "-300")
+        TypeInto(form, "txtResetField", "0")
         TypeInto(form, "txtFrom", "100")
         TypeInto(form, "txtTo", "400")
         TypeInto(form, "txtInc", "20")

@@ -341,6 +341,7 @@ Public Class clsVTransfer
 
 
         Try
+            myCurGainSelect = CShort(qst.Barx2G3Parameters.ResistanceGainSelect)
             If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
 
             qst.Normalization.InitTest(TestID, -1)

@@ -114,7 +114,6 @@ Friend Class frmChartControl
         ' Setting Text in InitializeComponent raises TextChanged before Load builds the arrays.
         ' This guard skips those early calls.
         If txtManualMinMax Is Nothing Then Exit Sub
-        ' This local shadows the Val function, which is why the call below is fully qualified.
         Dim val As Double
         Dim index As Integer
         Index = Array.IndexOf(txtManualMinMax, eventSender)
@@ -122,7 +121,7 @@ Friend Class frmChartControl
             ' Partial entries such as "-" or an empty box fail IsNumeric, so the chart keeps its
             ' previous limit until the text parses.
             If IsNumeric(txtManualMinMax(Index).Text) Then
-                val = Microsoft.VisualBasic.Val(txtManualMinMax(Index).Text)
+                val = CDbl(txtManualMinMax(Index).Text)
             Else
                 Exit Sub ' non numeric reads zero! be careful
             End If

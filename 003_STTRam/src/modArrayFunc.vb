@@ -21,6 +21,7 @@ Module modArrayFunc
     ''' </summary>
     Private Function Tri(ByVal p As Double) As Double
         p = p Mod 360.0R
+        If p < 0.0R Then p += 360.0R
         If p >= 0.0R And p < 90.0R Then
             Return 2 * p / 180.0R
         ElseIf p >= 90.0R And p < 270.0R Then

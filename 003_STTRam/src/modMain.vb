@@ -663,6 +663,7 @@ Module modMain
         frmChart.TargetObject = targchart
         frmChart.TargetObject.grfdata = grfdata
         frmChart.ShowDialog(ownerform)
+        frmChart.Dispose()
         Return
     End Sub
     Public Sub ScaleChart(ByRef grfdata As Pesgo, ByRef targchart As ChartOptions)
@@ -682,7 +683,7 @@ Module modMain
     ''' quote stays unchanged.
     ''' </summary>
     Public Function RemoveOutsideQuotes(ByVal locstr As String) As String
-        If Left$(locstr, 1) = """" And Right$(locstr, 1) = """" Then
+        If Len(locstr) > 1 And Left$(locstr, 1) = """" And Right$(locstr, 1) = """" Then
             RemoveOutsideQuotes = Mid$(locstr, 2, Len(locstr) - 2)
         Else
             RemoveOutsideQuotes = locstr
@@ -776,7 +777,7 @@ Module modMain
                     ' Results row i describes Data column i + StrtCol.
                     Case "DATA"
                         last = .Results.Rows.Count - 1
-                        If last > .Data.Columns.Count - StrtCol Then
+                        If last > .Data.Columns.Count - 1 - StrtCol Then
                             last = .Data.Columns.Count - 1 - StrtCol
                         End If
                         For i = 0 To last
@@ -787,18 +788,19 @@ Module modMain
                             .Results.Rows(i).Item(3) = 0
                             .Results.Rows(i).Item(2) = 0
 
-                            Dim rcnt As Short = .Data.Rows.Count - 1
-                            For j = 0 To rcnt
-                                If .UseAllDataValues Or .Data.Rows(j).Item(i + StrtCol) <> .DataValueToIgnore Then
-                                    .Results.Rows(i).Item(3) = .Data.Rows(j).Item(i + StrtCol)
-                                    .Results.Rows(i).Item(2) = .Data.Rows(j).Item(i + StrtCol)
-                                    Exit For
-                                End If
-                            Next
                             ' Each value becomes value * norm0 + norm1 using the normalization
                             ' stored under the result name. The ignore test below applies to the
                             ' normalized value.
                             qst.Normalization.GetNormParams(.Results.Rows(i).Item(0), norm0, norm1)
+                            Dim rcnt As Short = .Data.Rows.Count - 1
+                            For j = 0 To rcnt
+                                locresval = Val(.Data.Rows(j).Item(i + StrtCol)) * norm0 + norm1
+                                If .UseAllDataValues Or locresval <> .DataValueToIgnore Then
+                                    .Results.Rows(i).Item(3) = locresval
+                                    .Results.Rows(i).Item(2) = locresval
+                                    Exit For
+                                End If
+                            Next
                             For j = 0 To rcnt
                                 If IsNothing(.Data.Rows(j).Item(i)) Then Exit For
                                 locresval = Val(.Data.Rows(j).Item(i + StrtCol)) * norm0 + norm1
@@ -821,14 +823,14 @@ Module modMain
                                 .Results.Rows(i).Item(3) = Math.Round(.Results.Rows(i).Item(3), 3)
                                 .Results.Rows(i).Item(2) = Math.Round(.Results.Rows(i).Item(2), 3)
                             Else 'if no data points were found the use the repeated avgerage
-                                .Results.Rows(i).Item(1) = Math.Round(.Data.Rows(j).Item(i + StrtCol), 2)
-                                .Results.Rows(i).Item(max + 1) = Math.Round(.Data.Rows(j).Item(i), 2)
+                                .Results.Rows(i).Item(1) = Math.Round(.Data.Rows(j - 1).Item(i + StrtCol), 2)
+                                .Results.Rows(i).Item(max + 1) = Math.Round(.Data.Rows(j - 1).Item(i + StrtCol), 2)
 
 
                                 .Results.Rows(i).Item(4) = 0
                                 .Results.Rows(i).Item(5) = 0
-                                .Results.Rows(i).Item(3) = Math.Round(.Data.Rows(j).Item(i + StrtCol), 2)
-                                .Results.Rows(i).Item(2) = Math.Round(.Data.Rows(j).Item(i + StrtCol), 2)
+                                .Results.Rows(i).Item(3) = Math.Round(.Data.Rows(j - 1).Item(i + StrtCol), 2)
+                                .Results.Rows(i).Item(2) = Math.Round(.Data.Rows(j - 1).Item(i + StrtCol), 2)
 
                             End If
                             If .Results.Rows(i).Item(1) <> 0 Then
@@ -993,7 +995,7 @@ Module modMain
 
         cMax = Math.Max(Math.Max(R, G), B)
         cMin = Math.Min(Math.Min(R, G), B)
-        L = CUShort((((cMax + cMin) * HLSMAX) + RGBMAX) / (2 * RGBMAX))
+        L = CUShort((((CInt(cMax) + cMin) * HLSMAX) + RGBMAX) / (2 * RGBMAX))
 
         If cMax = cMin Then
             S = 0
@@ -1003,7 +1005,7 @@ Module modMain
             If L <= (HLSMAX / 2) Then
                 S = ((((cMax - cMin) * HLSMAX) + ((cMax + cMin) / 2)) / (cMax + cMin))
             Else
-                S = CUShort(((cMax - cMin) * HLSMAX) + ((2 * RGBMAX - cMax - cMin) / 2))
+                S = CUShort((((cMax - cMin) * HLSMAX) + ((2 * RGBMAX - cMax - cMin) / 2)) / (2 * RGBMAX - cMax - cMin))
             End If
 
             Rdelta = CUShort(((((cMax - R) * (HLSMAX / 6)) + ((cMax - cMin) / 2)) / (cMax - cMin)))
@@ -1011,7 +1013,7 @@ Module modMain
             Bdelta = CUShort(((((cMax - B) * (HLSMAX / 6)) + ((cMax - cMin) / 2)) / (cMax - cMin)))
 
             If R = cMax Then
-                H = CType(Bdelta - Gdelta, UShort)
+                H = CUShort((CInt(Bdelta) - Gdelta + HLSMAX) Mod HLSMAX)
             Else
                 If G = cMax Then
                     H = CUShort((HLSMAX / 3) + Rdelta - Bdelta)
@@ -1075,15 +1077,15 @@ Module modMain
             If LUM <= (HLSMAX / 2) Then
                 Magic2 = CType((((LUM * (HLSMAX + sat)) + (HLSMAX / 2)) / HLSMAX), UShort)
             Else
-                Magic2 = CType(LUM + sat - ((LUM * sat) + (HLSMAX / 2)) / HLSMAX, UShort)
+                Magic2 = CType(CInt(LUM) + sat - ((CInt(LUM) * sat) + (HLSMAX / 2)) / HLSMAX, UShort)
             End If
 
             Magic1 = CUShort(2 * LUM - Magic2)
             ' Red and blue sample the hue 80 above and 80 below the given hue, and green samples
             ' the hue itself.
-            R = CType(((HueToRGB(CType(Magic1, Byte), CType(Magic2, Byte), CByte((hue + (HLSMAX / 3)) And &HFF)) * RGBMAX) + (HLSMAX / 2)) / HLSMAX, UShort)
+            R = CType(((HueToRGB(CType(Magic1, Byte), CType(Magic2, Byte), CByte((hue + (HLSMAX / 3)) Mod HLSMAX)) * RGBMAX) + (HLSMAX / 2)) / HLSMAX, UShort)
             G = CType(((HueToRGB(CType(Magic1, Byte), CType(Magic2, Byte), CByte(hue And &HFF)) * RGBMAX) + (HLSMAX / 2)) / HLSMAX, UShort)
-            B = CType(((HueToRGB(CType(Magic1, Byte), CType(Magic2, Byte), CByte((hue - (HLSMAX / 3)) And &HFF)) * RGBMAX) + (HLSMAX / 2)) / HLSMAX, UShort)
+            B = CType(((HueToRGB(CType(Magic1, Byte), CType(Magic2, Byte), CByte((hue - (HLSMAX / 3) + HLSMAX) Mod HLSMAX)) * RGBMAX) + (HLSMAX / 2)) / HLSMAX, UShort)
 
             If R > RGBMAX Then R = RGBMAX
             If G > RGBMAX Then G = RGBMAX

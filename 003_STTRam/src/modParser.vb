@@ -69,8 +69,8 @@ Module modParser
             .SetArgSep(","c)
             .DefineOprt("&", AddressOf logicand, 1)    ' use "&&" for logical and
             .DefineOprt("|", AddressOf logicor, 1)   ' use "||" for logical or
-            .DefineOprt("%", AddressOf modulus, 2)     ' modulus operator
-            .DefineOprt("//", AddressOf intdivide, 2)     ' integer divide operator
+            .DefineOprt("%", AddressOf modulus, 4)     ' modulus operator
+            .DefineOprt("//", AddressOf intdivide, 4)     ' integer divide operator
             .DefineOprt("<>", AddressOf opnotEqual, 2)   ' use "!=" for not equal
             .DefineFun("int", AddressOf fInt)
             .DefineFun("frac", AddressOf ffrac)

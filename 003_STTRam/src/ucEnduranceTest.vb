@@ -241,7 +241,7 @@ Partial Public Class ucEnduranceTest
                             SCResults.Clear()
                             SCResults.Add("Resistance (Ohm)")
                         Else
-                            If pr.eTest <> "" Then FillResultValueItems(SCResults, pr.eTest, True, True) ' string does not like inout parameters
+                            If pr.eTest <> "" Then FillResultValueItems(SCResults, pr.eTest, True, True) Else SCResults.Clear() ' string does not like inout parameters
                         End If
                         ' The list is rebuilt each time an editor opens, so it follows the test of
                         ' the current row.

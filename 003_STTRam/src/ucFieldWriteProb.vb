@@ -57,6 +57,7 @@ Partial Public Class ucFieldWriteProb
             txtFrom.Text = CStr(OwnerTest.SweepFrom)
             cmbTrendLineType.SelectedIndex = CInt(OwnerTest.CurveFitSelection)
             txtDiscrete.Text = OwnerTest.DiscreteVals
+            txtTestAt.Text = OwnerTest.TestAt
             chkDiscrete.Checked = OwnerTest.DiscreteSw
 
             ScaleChart(grfdata, OwnerTest.TestChartOptions)

@@ -20,6 +20,8 @@ Partial Public Class ucMTJRes
 
         lblCapBias.Text = "Bias (" & OwnerTest.BiasUnitLookup(OwnerTest.VBiasMode) & ")"
 
+        RefreshMinResValue()
+
     End Sub
 
     Private Sub cmdChartControl_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdChartControl.Click
@@ -148,7 +150,11 @@ Partial Public Class ucMTJRes
     Private Sub txtAvg_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAvg.Leave
         ' CShort throws on non-numeric text or on values outside the Int16 range. The text box is
         ' rewritten afterwards to show the value the property kept.
-        OwnerTest.Averages = CShort(txtAvg.Text) 'to call assign
+        Try
+            OwnerTest.Averages = CShort(txtAvg.Text) 'to call assign
+        Catch ex As InvalidCastException
+        Catch ex As OverflowException
+        End Try
         txtAvg.Text = OwnerTest.Averages
     End Sub
 
@@ -187,23 +193,42 @@ Partial Public Class ucMTJRes
     End Sub
 
     Private Sub txtCycleDelay_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCycleDelay.Leave
-        OwnerTest.CycleDelay = CSng(txtCycleDelay.Text)
+        Try
+            OwnerTest.CycleDelay = CSng(txtCycleDelay.Text)
+        Catch ex As InvalidCastException
+        Catch ex As OverflowException
+        End Try
         txtCycleDelay.Text = OwnerTest.CycleDelay
     End Sub
 
     Private Sub txtCycles_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCycles.Leave
-        OwnerTest.Cycles = CShort(txtCycles.Text)
+        Try
+            OwnerTest.Cycles = CShort(txtCycles.Text)
+        Catch ex As InvalidCastException
+        Catch ex As OverflowException
+        End Try
         txtCycles.Text = OwnerTest.Cycles
     End Sub
 
     Private Sub txtField_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtField.Leave
-        OwnerTest.Field = CSng(txtField.Text)
+        Try
+            OwnerTest.Field = CSng(txtField.Text)
+        Catch ex As InvalidCastException
+        Catch ex As OverflowException
+        End Try
         txtField.Text = CStr(OwnerTest.Field)
     End Sub
 
     Private Sub txtfirsptdelay_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtfirsptdelay.Leave
-        ' Unlike the other fields, this text is not rewritten from the property.
-        OwnerTest.FirstPtDelay = CSng(txtfirsptdelay.Text)
+        ' Unlike the other fields, this text is rewritten from the property only when the entry
+        ' cannot be converted.
+        Try
+            OwnerTest.FirstPtDelay = CSng(txtfirsptdelay.Text)
+        Catch ex As InvalidCastException
+            txtfirsptdelay.Text = OwnerTest.FirstPtDelay
+        Catch ex As OverflowException
+            txtfirsptdelay.Text = OwnerTest.FirstPtDelay
+        End Try
     End Sub
 
     Public Overrides Sub RunTimeInit(ByRef OwnerTestptr As Quasi97.clsQSTTestNET)

@@ -332,7 +332,7 @@ Public Class ucRVHSCAN
     Private Sub txtFieldAngle_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFieldAngle.Leave
         ' The angle is stored before the check, so the message only warns and leaves the value in
         ' place.
-        OwnerTest.FieldAngle = CSng(txtFieldAngle.Text)
+        If IsNumeric(txtFieldAngle.Text) Then OwnerTest.FieldAngle = CSng(txtFieldAngle.Text)
         txtFieldAngle.Text = CStr(OwnerTest.FieldAngle)
         If QPSSplit Is Nothing Then
             If txtFieldAngle.Text <> "" Then
@@ -352,7 +352,7 @@ Public Class ucRVHSCAN
 
     Private Sub txtStaticField_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtStaticField.Leave
         ' The static field is stored before the check, so the message only warns.
-        OwnerTest.StaticField = CSng(txtStaticField.Text)
+        If IsNumeric(txtStaticField.Text) Then OwnerTest.StaticField = CSng(txtStaticField.Text)
         txtStaticField.Text = CStr(OwnerTest.StaticField)
         If QPSSplit Is Nothing Then
             If txtStaticField.Text <> "" Then

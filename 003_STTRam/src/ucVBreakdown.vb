@@ -103,6 +103,11 @@ Public Class ucVBreakdown
             Me.Text = OwnerTest.TestID & "." & OwnerTest.UserName
 
             chkDisplayPlots.Checked = OwnerTest.PlotAllTests
+            If Me.OwnerTest.TestOption = 0 Then
+                _optTestOption_0.Checked = True
+            Else
+                _optTestOption_1.Checked = True
+            End If
             SetOptDisplay(Me.OwnerTest.TestOption)
         Catch ex As Exception
             modMain.ExceptionHandler("MyActivate", ex, ERRModID)
@@ -165,9 +170,7 @@ Public Class ucVBreakdown
     End Sub
 
     Private Sub chkDisplayPlots_checkedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkDisplayPlots.CheckedChanged
-        If eventSender.Checked Then
-            OwnerTest.PlotAllTests = eventSender.checked
-        End If
+        OwnerTest.PlotAllTests = eventSender.checked
 
     End Sub
 
@@ -283,6 +286,8 @@ Public Class ucVBreakdown
                                 SCResults.Add("Resistance (Ohm)")
                             ElseIf .eTest <> "" Then
                                 FillResultValueItems(SCResults, .eTest, True, True)
+                            Else
+                                SCResults.Clear()
                             End If
                         End With
                         .Items.AddRange(SCResults.ToArray)

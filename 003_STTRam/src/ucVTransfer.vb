@@ -67,7 +67,7 @@ Public Class ucVTransfer
         ' channel numbering.
         OwnerTest.Channel = cmbDevice.SelectedIndex
         If OwnerTest.Channel > 0 Then
-            OwnerTest.VBiasMode = True
+            OwnerTest.VBiasMode = False
             cmbBiasMode.SelectedIndex = 1
         End If
         ' The bias mode can only be changed on the Read channel.

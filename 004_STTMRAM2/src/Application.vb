@@ -70,7 +70,7 @@ Public Class Application
 
     Public Sub Initialize2(ByRef qs As Quasi97.Application)
         'application initialization code...called before basic initialization
-        Dim dutMode As Short
+        Dim dutMode As Short = CShort(DUTINTERFMODE.NORMALUNGND)
         Dim myDBtable As String
 
         Try
@@ -293,7 +293,7 @@ Public Class Application
             If Not STTOpt(i) Is Nothing Then
                 If srcobj Is STTOpt(i).GetHandle Then
                     If v Then
-                        Pulsers(i) = Nothing
+                        If i <= UBound(Pulsers) Then Pulsers(i) = Nothing
                     Else
                         ' Rebuilds STTOpt and Pulsers for every pulser, not only index i.
                         InitPulsers()

@@ -119,6 +119,7 @@ Public Class clsErrorRate : Inherits clsQSTTestNET
         Dim Biases(1) As Single
         Dim OldField As Single
         Dim OldSenseMode, doStress As Boolean
+        Dim adcSaved, biasSaved, fieldSaved, senseSaved As Boolean
         Try
             If qst.OptionsParameters.AutoClearResults Then
                 ClearResults()
@@ -132,6 +133,7 @@ Public Class clsErrorRate : Inherits clsQSTTestNET
             ' The caller's ADC choice is kept here and put back at the end, because the high-speed
             ' ADC is forced for this test.
             SaveMeasureQSTADC = qst.Barx2G3Parameters.UseQSTADC   'With new pulsers can measure resistance at end of wdw
+            adcSaved = True
             qst.Barx2G3Parameters.UseQSTADC = True  'Use High speed ADC
             qst.QSTHardware.SkipAutoLoGainCal = False
             doStress = PreCon.HasEnabledStressItems
@@ -155,12 +157,14 @@ Public Class clsErrorRate : Inherits clsQSTTestNET
             If IsMultiPulsers Then
                 Biases(otherChan) = qst.QSTHardware.GetReadBias(otherChan)
             End If
+            biasSaved = True
             If Not QPSSplit Is Nothing Then
                 ' The field is saved so it can be restored after an SAF reset changes it.
                 OldField = QPSSplit.GetField
             Else
                 OldField = qst.QSTHardware.GetField
             End If
+            fieldSaved = True
             Select Case InitialResetOption
                 Case 0  ' None
                     ' Do nothing
@@ -186,6 +190,7 @@ Public Class clsErrorRate : Inherits clsQSTTestNET
             ' Current sense mode is needed during the test and is switched back off only if it was
             ' off before.
             OldSenseMode = Pulsers(chan).CurrentSenseMode
+            senseSaved = True
             If OldSenseMode = False Then
                 GCurrentSenseMode(True)
             End If
@@ -216,23 +221,32 @@ Public Class clsErrorRate : Inherits clsQSTTestNET
                 qst.QuasiParameters.LogResults(Me)
             End If
             If doStress Then PreCon.RunStress(2)
-            If OldSenseMode = False Then
-                GCurrentSenseMode(False)
-            End If
-
-            qst.QSTHardware.SetBias(chan, Biases(chan))
-            If IsMultiPulsers Then
-                qst.QSTHardware.SetBias(otherChan, Biases(otherChan))
-            End If
-
-            If Not QPSSplit Is Nothing Then
-                QPSSplit.SetField(OldField)
-            Else
-                qst.QSTHardware.SetField(0, OldField)
-            End If
-            qst.Barx2G3Parameters.UseQSTADC = SaveMeasureQSTADC  'Use ADC specified in Options Tab of QuasiDB program
         Catch ex As Exception
             ExceptionHandler("RunTest", ex, ErrModId)
+        Finally
+            Try
+                If senseSaved AndAlso OldSenseMode = False Then
+                    GCurrentSenseMode(False)
+                End If
+
+                If biasSaved Then
+                    qst.QSTHardware.SetBias(chan, Biases(chan))
+                    If IsMultiPulsers Then
+                        qst.QSTHardware.SetBias(otherChan, Biases(otherChan))
+                    End If
+                End If
+
+                If fieldSaved Then
+                    If Not QPSSplit Is Nothing Then
+                        QPSSplit.SetField(OldField)
+                    Else
+                        qst.QSTHardware.SetField(0, OldField)
+                    End If
+                End If
+                If adcSaved Then qst.Barx2G3Parameters.UseQSTADC = SaveMeasureQSTADC  'Use ADC specified in Options Tab of QuasiDB program
+            Catch ex As Exception
+                ExceptionHandler("RunTest", ex, ErrModId)
+            End Try
         End Try
     End Sub
 
@@ -318,10 +332,10 @@ Public Class clsErrorRate : Inherits clsQSTTestNET
             ' of the wait.
             swEndurance.Wait(CSng(4 * PulseWidth / 1000))    'purposefully wiat longer in case there is any padding to the first pulse.
             swEndurance.Reset()
-            ' The timeout is 2*Cycles*(PulseWidth+2) us expressed in ms. The defaults of 100
-            ' cycles and 1 us give 0.6 ms. The loop also ends when the pulser stops or the test is
+            ' The timeout is 4*Cycles*(PulseWidth+2) us expressed in ms. The defaults of 100
+            ' cycles and 1 us give 1.2 ms. The loop also ends when the pulser stops or the test is
             ' aborted.
-            While Pulsers(CurChan).CheckRunStatus() And (AbortTest = False) And (swEndurance.ElapsedTimems() < (CInt(2 * Cycles) * (PulseWidth + 2) / 1000))
+            While Pulsers(CurChan).CheckRunStatus() And (AbortTest = False) And (swEndurance.ElapsedTimems() < (CInt(4 * Cycles) * (PulseWidth + 2) / 1000))
                 'DISABLE MESSAGE QUEUE CHECKING EXCEPT FOR SLOW RESPONSIVE PLSES
                 If (((CInt(Cycles) * 4 * (PulseWidth + 2)) / 1000) > 100) Then
                     System.Windows.Forms.Application.DoEvents()

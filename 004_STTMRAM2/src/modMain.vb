@@ -439,6 +439,7 @@ Optional label As String = "") As Boolean
 
         ' Fill An Oval With The Label Back Style
         e.Graphics.FillEllipse(b, Rectangle.Inflate(r, -1, -1))
+        b.Dispose()
     End Sub
 
 #End Region

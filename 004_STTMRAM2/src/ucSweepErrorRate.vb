@@ -314,8 +314,8 @@ Public Class ucSweepErrorRate
         Try
 
             Dim b As Boolean = chkAsymPulses.Checked
-            txtResetPulse.Enabled = b
-            lblResetPulse.Enabled = b
+            txtResetPulse.Enabled = b Or (OwnerTest.InitialResetOption = clsErrorRateSweep.ResetOptEnum.ResetByPulse)
+            lblResetPulse.Enabled = txtResetPulse.Enabled
 
             tbT5.Enabled = b
 
@@ -663,16 +663,22 @@ Public Class ucSweepErrorRate
     End Sub
 
     Private Sub TxtBxAutoVBias_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtBxAutoVBias.Leave
-        ' The text is converted implicitly, and non-numeric text throws out of this handler.
+        ' The text is converted implicitly. Non-numeric text is rejected and the stored value is shown again.
         ' Reading the property back shows the value in the form the test stored it.
-        OwnerTest.AutoDetectMaxVBias = TxtBxAutoVBias.Text
+        Try
+            OwnerTest.AutoDetectMaxVBias = TxtBxAutoVBias.Text
+        Catch ex As Exception
+        End Try
         TxtBxAutoVBias.Text = OwnerTest.AutoDetectMaxVBias
     End Sub
 
     Private Sub tbT5_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbT5.Leave
-        ' Single.Parse uses the current culture and throws on empty or non-numeric text. Nothing
-        ' in this handler catches it.
-        OwnerTest.t5 = Single.Parse(tbT5.Text)
+        ' Single.Parse uses the current culture and throws on empty or non-numeric text. Such
+        ' text is rejected and the stored value is shown again.
+        Try
+            OwnerTest.t5 = Single.Parse(tbT5.Text)
+        Catch ex As Exception
+        End Try
         tbT5.Text = OwnerTest.t5
     End Sub
 

@@ -200,7 +200,7 @@ Partial Public Class ucVSwitch2
         txtInc.Text = OwnerTest.SweepIncrement
     End Sub
     Private Sub txtPulseON_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtPulseON.Leave
-        OwnerTest.PulseWidth = Single.Parse(txtPulseON.Text)
+        If txtPulseON.Text <> CStr(Math.Round(OwnerTest.PulseWidth, 3)) Then OwnerTest.PulseWidth = Single.Parse(txtPulseON.Text)
         ' The stored PulseWidth keeps full precision; rounding affects only the text.
         txtPulseON.Text = Math.Round(OwnerTest.PulseWidth, 3)
     End Sub

@@ -157,7 +157,7 @@ Public Class clsRVHScan
                     Else
                         DelimStr = Chr(9)
                     End If
-                    rslt.Data.Rows.Add()
+                    If Idx >= rslt.Data.Rows.Count Then rslt.Data.Rows.Add()
                     rslt.Data.Rows(Idx)(0) = Val(ParseNext(LineBuf, DelimStr))
                     For I As Short = 1 To cycle
                         rslt.Data.Rows(Idx)(2 * I - 1) = Val(ParseNext(LineBuf, DelimStr))

@@ -125,9 +125,9 @@ Public Class ResultNet
         End If
     End Sub
 
-    ''' <summary>fromResults False: as CalcStats("Data", StrtCol); True: as CalcStats("Result").</summary>
-    Public Sub CalcStats2(ByVal fromResults As Boolean, ByVal StrtCol As Integer)
-        CalcStats(If(fromResults, "Result", "Data"), StrtCol)
+    ''' <summary>fromData True: as CalcStats("Data", StrtCol); False (what the add-ins pass, after results per cycle): as CalcStats("Result").</summary>
+    Public Sub CalcStats2(ByVal fromData As Boolean, ByVal StrtCol As Integer)
+        CalcStats(If(fromData, "Data", "Result"), StrtCol)
     End Sub
 
     Private Sub FillStats(ByVal row As DataRow, ByVal values As IEnumerable(Of Object))

@@ -150,9 +150,8 @@ Public Class MeasurementTests
         AssertNear(cell.Rhigh, Cycle(r, "Rh (Ohm)", 1), 0.001 * cell.Rhigh)
     End Sub
 
-    <Fact>
-    Public Sub HTransferFromAFileAnalysesEachCycleOfTheCurveInTheFile()
-        ' Two cycles of a square loop: Rl 500/520, Rh 800/860, switching at +35/+45 and -45/-55 Oe.
+    ''' <summary>A transfer curve file of two cycles of a square loop: Rl 500/520, Rh 800/860, switching at +35/+45 and -45/-55 Oe.</summary>
+    Private Shared Function TwoCycleLoopFile() As String
         Dim file As String = IO.Path.GetTempFileName()
         Dim lines As New List(Of String)
         For h = -100 To 100 Step 1
@@ -164,6 +163,12 @@ Public Class MeasurementTests
             lines.Add(String.Join(",", rows))
         Next
         IO.File.WriteAllLines(file, lines)
+        Return file
+    End Function
+
+    <Fact>
+    Public Sub HTransferFromAFileAnalysesEachCycleOfTheCurveInTheFile()
+        Dim file As String = TwoCycleLoopFile()
         Dim ht As STTRam.clsHTransfer = Test("H-Transfer")
         SetParams(ht, "Cycles=2", "Sweep From (Oe)=-100", "Curve Per Cycle=True")
         ht.RunTestCustom(file)
@@ -178,6 +183,22 @@ Public Class MeasurementTests
         Assert.Equal({-46.0, -56.0}, {Cycle(r, "Hl (Oe)", 1), Cycle(r, "Hl (Oe)", 2)})
         Assert.Equal({41.0, 51.0}, {Cycle(r, "Hc (Oe)", 1), Cycle(r, "Hc (Oe)", 2)})
         Assert.Equal({-5.0, -5.0}, {Cycle(r, "Hoffs (Oe)", 1), Cycle(r, "Hoffs (Oe)", 2)})
+    End Sub
+
+    <Fact>
+    Public Sub RVHScanFromAFileAnalysesEachCycleOfTheCurveInTheFile()
+        Dim file As String = TwoCycleLoopFile()
+        Dim scan As STTRam.clsRVHScan = Test("RVHScan")
+        scan.Cycles = 2
+        scan.CurvePerCycle = True
+        scan.RunTestCustom(file)
+        IO.File.Delete(file)
+
+        Dim r = scan.colResults(0)
+        Assert.Equal("", Messages())
+        Assert.Equal({500.0, 520.0}, {Cycle(r, "Rl (Ohm)", 1), Cycle(r, "Rl (Ohm)", 2)})
+        Assert.Equal({800.0, 860.0}, {Cycle(r, "Rh (Ohm)", 1), Cycle(r, "Rh (Ohm)", 2)})
+        Assert.Equal({41.0, 51.0}, {Cycle(r, "Hc (Oe)", 1), Cycle(r, "Hc (Oe)", 2)})
     End Sub
 
     <Fact>

@@ -87,6 +87,20 @@ Public Class LinkedTests
         Assert.Equal(CSng(rows.Last()(0)), CSng(form.grfdata.PeData.X(0, rows.Count - 1)))
     End Sub
 
+    <Fact>
+    Public Sub VBreakdownRampsDownWhenSweepFromLiesAboveSweepTo()
+        Dim vb As STTRam.clsVBreakDown = Test("V-Breakdown")
+        Dim form = OpenWithResistanceFailOn("V-Breakdown", vb.FailOnParams, 10000, 10000)
+        TypeInto(form, "txtFrom", "60")
+        TypeInto(form, "txtTo", "1")
+        TypeInto(form, "txtInc", "20")
+        TypeInto(form, "txtStressTime", "0.001")
+        Quasi97.TestShell.RunTestNET(vb)
+
+        ' The reading before any stress, then each level down to the one within half a step of 1.
+        Assert.Equal({0.0F, 60.0F, 40.0F, 20.0F, 0.0F}, vb.colResults(0).GetDataColumn(0))
+    End Sub
+
     ''' <summary>Types text into the box a user finds beside the label caption (same row, nearest to its right).</summary>
     Private Shared Sub TypeBeside(ByVal form As Control, ByVal caption As String, ByVal text As String)
         Dim all As Func(Of Control, IEnumerable(Of Control)) = Nothing

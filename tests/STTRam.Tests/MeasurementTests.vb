@@ -103,6 +103,9 @@ Public Class MeasurementTests
         TypeInto(form, "txtAvg", "5")
         Assert.Contains("Averages. 5 is out of range: 10 .. 255; ", Messages())
         Assert.Equal(10S, mtj.Averages)
+        ' Text that is no number is refused and the box shows the kept value again.
+        TypeInto(form, "txtCycles", "four")
+        Assert.Equal("4", Find(Of TextBox)(form, "txtCycles").Text)
     End Sub
 
     <Fact>

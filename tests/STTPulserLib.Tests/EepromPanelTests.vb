@@ -22,6 +22,12 @@ Public Class EepromPanelTests
             Assert.Equal("7", spi.EEGetReadField(11))
             Assert.Equal(1S, spi.Initialized) ' its CRC checks
             Assert.Equal("Read EEPROM - OK", diag.lstStatus.Items(0))
+            ' A text longer than a field: the chip keeps its first 8 characters, which the CRC covers.
+            spi.EESetField(11, "seven or so")
+            Press(diag.ee.btnEEWrite)
+            Press(diag.ee.btnEERead)
+            Assert.Equal("seven or", spi.EEGetReadField(11))
+            Assert.Equal(1S, spi.Initialized)
             ' The grid shows the field's name and the value read: text (dark pixels) in both cells.
             Dim grd As DataGridView = diag.ee.grdEEPROM
             Using shown As New Bitmap(grd.Width, grd.Height)

@@ -156,15 +156,15 @@ Public Class clsEnduranceTest
     ''' </summary>
     Private Function RunStress(ByRef chan As Int16, ByRef NumofIter As Single) As Single
         Dim tdx As Single
-        Dim PlanarModeRememberMe As Single
-        Dim LastFieldVal As Boolean
+        Dim SavedField As Single
+        Dim SavedSenseMode As Boolean
         Dim StateSaved As Boolean = False
 
         Dim BiasTimer As New CStopWatchMM
         Dim VoltTimer As New CStopWatchMM
         Dim ParamLoopTimer As New CStopWatchMM
-        Dim ULimitsV(1) As Single
-        Dim LimDir(1) As Int16
+        Dim SavedReadBias(1) As Single
+        Dim SavedTestMode(1) As Int16
 
         Try
             ' make sure the test is enabled before continuing
@@ -178,35 +178,35 @@ Public Class clsEnduranceTest
             ' Test modes are saved because the stress switches the pulsers to XXTSS. Finally
             ' writes them back.
             If IsMultiPulsers Then
-                LimDir(0) = Pulsers(0).TestMode
-                LimDir(1) = Pulsers(1).TestMode
+                SavedTestMode(0) = Pulsers(0).TestMode
+                SavedTestMode(1) = Pulsers(1).TestMode
             Else
-                LimDir(0) = Pulsers(chan).TestMode            'Remember the test mode
+                SavedTestMode(0) = Pulsers(chan).TestMode            'Remember the test mode
             End If
 
             ' Read bias is saved here and set back in Finally.
             BiasTimer.Reset()
             If IsMultiPulsers Then
-                ULimitsV(0) = qst.QSTHardware.GetReadBias(0)
-                ULimitsV(1) = qst.QSTHardware.GetReadBias(1)
+                SavedReadBias(0) = qst.QSTHardware.GetReadBias(0)
+                SavedReadBias(1) = qst.QSTHardware.GetReadBias(1)
             Else
-                ULimitsV(0) = qst.QSTHardware.GetReadBias(chan)
+                SavedReadBias(0) = qst.QSTHardware.GetReadBias(chan)
             End If
 
             ' The present field is saved and HBias applied for the stress. Finally restores the
             ' saved field after waiting one pulse width.
             If Not QPSSplit Is Nothing Then
                 'Qpssplit Present
-                PlanarModeRememberMe = QPSSplit.GetField()
+                SavedField = QPSSplit.GetField()
                 QPSSplit.SetField(mvarHBias)
             Else
-                PlanarModeRememberMe = qst.QSTHardware.GetField(0)
+                SavedField = qst.QSTHardware.GetField(0)
                 qst.QSTHardware.SetField(0, mvarHBias)
             End If
             ' Sense mode is read before the stress. Bias mode is switched on only if it was off,
             ' and Finally switches it back off under the same condition.
-            LastFieldVal = Pulsers(qst.QSTHardware.MRChannel Mod 2).CurrentSenseMode
-            If LastFieldVal = False Then GVBiasMode(True)
+            SavedSenseMode = Pulsers(qst.QSTHardware.MRChannel Mod 2).CurrentSenseMode
+            If SavedSenseMode = False Then GVBiasMode(True)
 
 
             'Make sure its a valid paramter
@@ -285,25 +285,25 @@ Public Class clsEnduranceTest
 
         Finally
             If StateSaved Then
-                If LastFieldVal = False Then GVBiasMode(False)
+                If SavedSenseMode = False Then GVBiasMode(False)
 
-                'restore old max/min
+                'restore the read biases and test modes
                 If IsMultiPulsers Then
-                    qst.QSTHardware.SetBias(0, ULimitsV(0))
-                    qst.QSTHardware.SetBias(1, ULimitsV(1))
-                    Pulsers(0).TestMode = LimDir(0)
-                    Pulsers(1).TestMode = LimDir(1)
+                    qst.QSTHardware.SetBias(0, SavedReadBias(0))
+                    qst.QSTHardware.SetBias(1, SavedReadBias(1))
+                    Pulsers(0).TestMode = SavedTestMode(0)
+                    Pulsers(1).TestMode = SavedTestMode(1)
                 Else
-                    qst.QSTHardware.SetBias(qst.QSTHardware.MRChannel, ULimitsV(0))
-                    Pulsers(chan).TestMode = LimDir(0)
+                    qst.QSTHardware.SetBias(qst.QSTHardware.MRChannel, SavedReadBias(0))
+                    Pulsers(chan).TestMode = SavedTestMode(0)
                 End If
 
                 GTimer.Wait(mvarPulseWidth / 1000)
                 If Not QPSSplit Is Nothing Then
                     'Qpssplit Present
-                    QPSSplit.SetField(PlanarModeRememberMe)
+                    QPSSplit.SetField(SavedField)
                 Else
-                    qst.QSTHardware.SetField(0, PlanarModeRememberMe)
+                    qst.QSTHardware.SetField(0, SavedField)
                 End If
             End If
             QSTStat = ""

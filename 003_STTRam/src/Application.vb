@@ -141,7 +141,7 @@ Public Class Application
 
     Public Sub Initialize2(ByRef qs As Quasi97.Application)
 
-        Dim gsSaveSkipAutoLoGain As Short = DUTINTERFMODE.NORMALUNGND
+        Dim SavedDutInterface As Short = DUTINTERFMODE.NORMALUNGND
 
         Try
 
@@ -262,10 +262,10 @@ Public Class Application
                     Pulsers(1).SetVBias(0, 1)
                     Pulsers(1).TestMode = 1
                 End If
-                ' gsSaveSkipAutoLoGain here holds the current DUT interface mode, so the
-                ' Finally block can put it back after setup runs in NORMALUNGND.
-                gsSaveSkipAutoLoGain = qst.DutBoardParameters.DutInterface
-                If gsSaveSkipAutoLoGain <> DUTINTERFMODE.NORMALUNGND Then
+                ' The current DUT interface mode is saved, so the Finally block can put it back
+                ' after setup runs in NORMALUNGND.
+                SavedDutInterface = qst.DutBoardParameters.DutInterface
+                If SavedDutInterface <> DUTINTERFMODE.NORMALUNGND Then
                     qst.DutBoardParameters.DutInterface = DUTINTERFMODE.NORMALUNGND
                     ' The 100 ms pause follows only an actual change of interface mode.
                     Threading.Thread.Sleep(100)
@@ -297,8 +297,8 @@ Public Class Application
         Finally
             ' Runs after success and after an exception, and only writes back when the saved
             ' mode differed from NORMALUNGND.
-            If gsSaveSkipAutoLoGain <> DUTINTERFMODE.NORMALUNGND And Not qst Is Nothing Then
-                qst.DutBoardParameters.DutInterface = gsSaveSkipAutoLoGain
+            If SavedDutInterface <> DUTINTERFMODE.NORMALUNGND And Not qst Is Nothing Then
+                qst.DutBoardParameters.DutInterface = SavedDutInterface
             End If
         End Try
     End Sub 'Initialize

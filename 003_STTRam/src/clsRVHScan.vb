@@ -2080,14 +2080,14 @@ RestoreSettings:
         Dim currMeasI As Boolean
         Dim TestWatch As New CStopWatchMM
         Dim LoGainCalFlag As Boolean
-        Dim BiasVolt(1), VCC As Single
+        Dim BiasVolt(1), OldField As Single
         Dim VoltageBiases As New clsBias
-        Dim OldAutoLOGainCal As Boolean
+        Dim OldUseQSTADC As Boolean
         '-----------
 
         'record the original bias values in order to reapply after the test
 
-        Dim Q2001Chan As Short
+        Dim RowIdx As Short
 
         Select Case qst.QSTHardware.MRChannel
             Case 0
@@ -2106,13 +2106,13 @@ RestoreSettings:
 
         'record the orril F1 if pg bias values in order to reapply alter the test
         If Not QPSSplit Is Nothing Then
-            VCC = QPSSplit.GetField
+            OldField = QPSSplit.GetField
         Else
-            VCC = qst.QSTHardware.GetField(0)
+            OldField = qst.QSTHardware.GetField(0)
         End If
         currMeasI = Pulsers(CurChan).CurrentSenseMode
 
-        OldAutoLOGainCal = qst.Barx2G3Parameters.UseQSTADC
+        OldUseQSTADC = qst.Barx2G3Parameters.UseQSTADC
         LoGainCalFlag = qst.QSTHardware.SkipAutoLoGainCal
         Try
             If qst.OptionsParameters.AutoClearResults Then ClearResults()
@@ -2222,9 +2222,8 @@ RestoreSettings:
             Dim CoolWatch As New CStopWatchMM
             Dim CBin(UBound(PulseAmpBuf), UBound(HValsBuf), 0) As Single
 
-            ' Q2001Chan is the running row index; starting at -1 makes the first increment point
-            ' at row 0.
-            Q2001Chan = -1
+            ' Starting at -1 makes the first increment point at row 0.
+            RowIdx = -1
 
             For LoIdx As Integer = 0 To UBound(PulseAmpBuf)
 
@@ -2243,9 +2242,9 @@ RestoreSettings:
                     AbortTest = qst.QuasiParameters.AbortTest
                     If AbortTest Then Exit For
 
-                    Q2001Chan += 1
+                    RowIdx += 1
 
-                    Dim row As DataRow = rslt.Data.Rows(Q2001Chan)
+                    Dim row As DataRow = rslt.Data.Rows(RowIdx)
 
                     If mvarResetEachField Then
                         ResetMTJ(CurChan)
@@ -2287,10 +2286,10 @@ RestoreSettings:
                 Do While (CoolWatch.ElapsedTimems() < mvarMagnetCoolDownTime And Not AbortTest)
                     System.Windows.Forms.Application.DoEvents()
                 Loop
-                QSTProgress(Me) = (1.0F * (Q2001Chan + 1)) / ((UBound(PulseAmpBuf) + 1) * (UBound(HValsBuf) + 1))
+                QSTProgress(Me) = (1.0F * (RowIdx + 1)) / ((UBound(PulseAmpBuf) + 1) * (UBound(HValsBuf) + 1))
             Next
 
-            Q2001Chan += 1
+            RowIdx += 1
             ' Data is announced as a grid of pulse amplitudes by fields.
             RaiseNewDataAvailable(colResults.Count, 1, UBound(PulseAmpBuf) + 1, UBound(HValsBuf) + 1)
 
@@ -2322,7 +2321,7 @@ RestoreSettings:
         Finally
             ' These restores are in Finally, so an exception mid-scan still returns bias mode,
             ' bias, field and ADC choice to their saved values.
-            qst.Barx2G3Parameters.UseQSTADC = OldAutoLOGainCal
+            qst.Barx2G3Parameters.UseQSTADC = OldUseQSTADC
             qst.QSTHardware.SkipAutoLoGainCal = LoGainCalFlag
 
             'restore the original bias values
@@ -2331,9 +2330,9 @@ RestoreSettings:
             VoltageBiases.SetBias(CurChan, BiasVolt(CurChan))
             If IsMultiPulsers Then VoltageBiases.SetBias(ChanIDX, BiasVolt(ChanIDX))
             If Not QPSSplit Is Nothing Then
-                QPSSplit.SetField(VCC)
+                QPSSplit.SetField(OldField)
             Else
-                qst.QSTHardware.SetField(0, VCC)
+                qst.QSTHardware.SetField(0, OldField)
             End If
 
             VoltageBiases.Restore()

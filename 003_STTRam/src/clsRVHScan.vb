@@ -539,10 +539,10 @@ Public Class clsRVHScan
                 tmp2buf(0) = Val(.Item(0)(0))
                 tmpbuf(0) = Val(.Item(0)(ColIdx))
                 diffmax = Math.Abs(tmpbuf(0) - Val(.Item(0)(ColIdx + 1)))
-                ' minval and maxval hold the larger and smaller reading at the field where forward
-                ' and return differ most. The names are swapped, as the TMR line shows.
-                minval = Math.Max(CSng(.Item(0)(ColIdx)), CSng(.Item(0)(ColIdx + 1)))     'we want the largest in case of abort
-                maxval = Math.Min(CSng(.Item(0)(ColIdx)), CSng(.Item(0)(ColIdx + 1)))     'we want the largest in case of abort
+                ' maxval and minval hold the larger and smaller reading at the field where forward
+                ' and return differ most.
+                maxval = Math.Max(CSng(.Item(0)(ColIdx)), CSng(.Item(0)(ColIdx + 1)))     'we want the largest in case of abort
+                minval = Math.Min(CSng(.Item(0)(ColIdx)), CSng(.Item(0)(ColIdx + 1)))     'we want the largest in case of abort
 
                 Dim tmp As Double
                 For Idx = 1 To .Count - 1
@@ -552,8 +552,8 @@ Public Class clsRVHScan
                     tmp = Math.Abs(CDbl(.Item(Idx)(ColIdx)) - CDbl(.Item(Idx)(ColIdx + 1)))
                     If tmp > diffmax Then
                         diffmax = tmp
-                        minval = Math.Max(CSng(.Item(Idx)(ColIdx)), CSng(.Item(Idx)(ColIdx + 1)))     'maxval
-                        maxval = Math.Min(CSng(.Item(Idx)(ColIdx)), CSng(.Item(Idx)(ColIdx + 1)))     'maxval
+                        maxval = Math.Max(CSng(.Item(Idx)(ColIdx)), CSng(.Item(Idx)(ColIdx + 1)))     'maxval
+                        minval = Math.Min(CSng(.Item(Idx)(ColIdx)), CSng(.Item(Idx)(ColIdx + 1)))     'minval
                     End If
                     BufIdx += 1
                 Next
@@ -692,7 +692,7 @@ Public Class clsRVHScan
             rslt.AddResult2(myNV.hoffs, Math.Round(hoffs, 1), cycle, False)
             rslt.AddResult2(myNV.hc, Math.Round(hc, 1), cycle, False)
             ' TMR = (larger - smaller) / smaller at the widest gap; 1200 and 1000 give 0.2.
-            tmr = (minval - maxval) / maxval 'maxvla = min resis, minvla=max resis
+            tmr = (maxval - minval) / minval
             If Rl = 0 Then
                 rslt.AddResult2(myNV.tmr, 0, cycle, False)        'defaults to zero if divide by zero
             Else

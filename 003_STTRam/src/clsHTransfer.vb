@@ -796,7 +796,7 @@ Public Class clsHTransfer
 
     Private Sub DoRunFastTransfer(ByRef rslt As ResultNet, ByRef cycle As Short, ByRef SetupNum As Short,
                                   ByVal PulserRout() As Single, Optional ByRef FileName As String = "")
-        Dim iBias As Single = 0 'set default arguement
+        Dim vBias As Single = 0 'set default arguement
         Dim DBOffsetBefore As Single
         Dim ibf() = New Single() {0.0#, 0.0#}
         Dim rConst As Single
@@ -816,16 +816,15 @@ Public Class clsHTransfer
             'get the mr channel
             accessChan = CByte(qst.QSTHardware.MRChannel)  'index into pulser array
 
-            ' Despite its name, the local iBias holds the bias voltage (ActBias * ActRes in the
-            ' else branch) and is passed as the vBias argument of CopyToRsltData, while
-            ' ibf(accessChan) is the bias current.
+            ' vBias is the bias voltage (ActBias * ActRes in the else branch) and ibf(accessChan)
+            ' the bias current, as CopyToRsltData takes them.
             If Pulsers(accessChan).CurrentSenseMode And Channel = Application.Channels.RD Then
                 ibf(0) = ActBias / (ActRes + PulserRout(0))
                 ibf(1) = ActBias / (ActRes + PulserRout(1))
-                iBias = ActBias
+                vBias = ActBias
             Else
                 'conversion from voltage to current
-                iBias = ActBias * ActRes
+                vBias = ActBias * ActRes
                 ibf = New Single() {ActBias, ActBias}
             End If
 
@@ -857,7 +856,7 @@ Public Class clsHTransfer
             End If
             QSTHardwarebase = Nothing
             DBOffsetBefore = DCIBefore(accessChan Mod 2)
-            CopyToRsltData(rslt, totcnt, accessChan, ibf(accessChan), iBias, cycle, DBOffsetBefore, PulserRout)
+            CopyToRsltData(rslt, totcnt, accessChan, ibf(accessChan), vBias, cycle, DBOffsetBefore, PulserRout)
 
         Catch ex As Exception
             ExceptionHandler("DoRunFastTransfer", ex, ERRModID)
@@ -868,7 +867,7 @@ Public Class clsHTransfer
 
     Private Sub DoRunTransferSoftwareMode(ByRef rslt As ResultNet, ByRef cycle As Short, ByRef SetupNum As Short,
                                           ByVal PulserRout() As Single, Optional ByRef FileName As String = "")
-        Dim iBias As Single
+        Dim vBias As Single
         Dim ibf() As Single = {0, 0}
         Dim rConst As Single
         Dim accessChan As Byte
@@ -891,10 +890,10 @@ Public Class clsHTransfer
             If Pulsers(accessChan).CurrentSenseMode Then
                 ibf(accessChan) = ActBias / (ActRes + PulserRout(accessChan))
                 ibf(1 - accessChan) = ActBias / (ActRes + PulserRout(1 - accessChan))
-                iBias = ActBias
+                vBias = ActBias
             Else
                 'conversion from voltage to current
-                iBias = ActBias * ActRes
+                vBias = ActBias * ActRes
                 ibf = New Single() {ActBias, ActBias}
             End If
             rConst = IIf(Pulsers(accessChan).CurrentSenseMode And Channel = Application.Channels.RD, Pulsers(accessChan).RRef, 1)
@@ -933,7 +932,7 @@ Public Class clsHTransfer
                 End If
             End With
             DBOffsetBefore = DCIBefore(accessChan Mod 2)
-            CopyToRsltData(rslt, totcnt, accessChan, ibf(accessChan), iBias, cycle, DBOffsetBefore, PulserRout)
+            CopyToRsltData(rslt, totcnt, accessChan, ibf(accessChan), vBias, cycle, DBOffsetBefore, PulserRout)
 
         Catch ex As Exception
             ExceptionHandler("DoRunFastTransfer", ex, ERRModID)

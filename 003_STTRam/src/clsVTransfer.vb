@@ -328,7 +328,7 @@ Public Class clsVTransfer
     Public Overrides Sub RunTest()
         Dim Rhslope As Double, Rlslope As Double, Rh_R2 As Double, Rl_R2 As Double
         Dim xx As Short, bb As Short, nPts As Short
-        Dim retTestbias As Single
+        Dim TurnRes As Single
         Dim Rhrpearson As Double, Rlrpearson As Double
         Dim myResult As New ResultNet
         Dim myCurGainSelect As Short
@@ -414,15 +414,14 @@ Public Class clsVTransfer
                 End If
             Next
 
-            ' retTestbias here holds the forward resistance at that row, the base for both switch
-            ' thresholds below.
-            retTestbias = CSng(myResult.Data.Rows(Turn).Item(1))
+            ' The forward resistance at that row is the base for both switch thresholds below.
+            TurnRes = CSng(myResult.Data.Rows(Turn).Item(1))
 
             For xx = 0 To CShort(myResult.Data.Rows.Count - 1)
                 ' The high switch is the first row at or above
                 ' base*(1+TMR*ResistanceThreshold/100). For example, base 1000 Ohm, TMR 1 and
                 ' threshold 50 give 1500 Ohm. An empty TMR makes the test never pass.
-                If CSng(myResult.Data.Rows(xx).Item(1)) >= retTestbias * (1 + TMR * ResistanceThreshold / 100) Then
+                If CSng(myResult.Data.Rows(xx).Item(1)) >= TurnRes * (1 + TMR * ResistanceThreshold / 100) Then
                     myFieldOK = True
                     myResult.AddResult(myNV.RHV, myResult.Data.Rows(xx).Item(0), 1, False)
                     ' A zero resistance is replaced with 0.001 in the table so the division below
@@ -459,11 +458,11 @@ Public Class clsVTransfer
             Turn = -1
             ' Scanning down from NC, Turn becomes the highest row with negative bias. The low
             ' switch is the first row whose reverse resistance is at or below the same threshold.
-            If retTestbias > 0 Then  ' only look at negative resistance values if the test bias was greater than zero
+            If TurnRes > 0 Then  ' only look at negative resistance values if the test bias was greater than zero
                 For xx = NC To 0 Step -1
                     If CSng(myResult.Data.Rows(xx).Item(0)) < 0 And Turn < 0 Then Turn = xx
 
-                    If CSng(myResult.Data.Rows(xx).Item(2)) <= retTestbias * (1 + TMR * ResistanceThreshold / 100) Then
+                    If CSng(myResult.Data.Rows(xx).Item(2)) <= TurnRes * (1 + TMR * ResistanceThreshold / 100) Then
                         myFieldOK = True
                         myResult.AddResult(myNV.RLV, myResult.Data.Rows(xx).Item(0), 1, False)
                         If CSng(myResult.Data.Rows(xx).Item(2)) = 0 Then myResult.Data.Rows(xx).Item(2) = 0.001

@@ -294,16 +294,15 @@ Public Class clsErrorRate : Inherits clsQSTTestNET
         Dim sThr As Single, phaseVBias As Single
         Dim errcode As Short, npos As Integer, nneg As Integer
         Dim Ir1 As Single, maxthrsh As Single, minthrsh As Single
-        Dim avethr As Single, junkres As Single
+        Dim avethr As Single
         Try
             ' The measured resistance is taken as the current state, and the other state is
             ' estimated as R*(TMR+1), e.g. 1000 Ohm with TMR 1 gives 2000 Ohm. A null TMR throws
             ' at .Value and ends up in the Catch, which returns 0.
             endres = MeasureQSTRes(255, CurChan, Application.Channels.RD)
-            junkres = endres
             'BASED ON THE FINAL RESISTANCE, DETERMINE THE RESISTANCE OF THE OPPOSITE STATE AS WELL.  THIS WILL
             'BE USED TO DETERMINE THE RAW THRESHOLD FOR THE UPCOMING PULSES.
-            Ir1 = junkres * (TMR.Value + 1)
+            Ir1 = endres * (TMR.Value + 1)
 
             'MODIFIED 11/1/2016 TO HANLDE ASYMMETRIC LOADS
             If OverridThresholduA = 0 Then

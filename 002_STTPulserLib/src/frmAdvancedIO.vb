@@ -321,7 +321,7 @@ Partial Friend Class frmAdvancedIO
 
         Dim errModN = "ReadIOInstructions"
         Dim purse() As String
-        Dim tmpList As New System.Collections.Generic.List(Of IOinstruction)
+        Dim tmpList As New List(Of IOinstruction)
 
 
         Try

@@ -128,7 +128,7 @@ Public Class ucSinglePulse
     Private Sub txtAvg_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAvg.Leave
         ' Val reads only the leading number, so "12abc" gives 12 and "abc" gives 0. CShort rounds
         ' half to even, so "2.5" gives 2; values outside the Short range are clamped first.
-        OwnerTest.Averages = CShort(Math.Max(CDbl(Short.MinValue), Math.Min(CDbl(Short.MaxValue), Val(txtAvg.Text))))
+        OwnerTest.Averages = CShort(Math.Max(Short.MinValue, Math.Min(Short.MaxValue, Val(txtAvg.Text))))
         txtAvg.Text = CStr(OwnerTest.Averages)
     End Sub
 
@@ -154,7 +154,7 @@ Public Class ucSinglePulse
     End Sub
 
     Private Sub txtPulses_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtPulses.Leave
-        OwnerTest.Pulses = CShort(Math.Max(CDbl(Short.MinValue), Math.Min(CDbl(Short.MaxValue), Val(txtPulses.Text))))
+        OwnerTest.Pulses = CShort(Math.Max(Short.MinValue, Math.Min(Short.MaxValue, Val(txtPulses.Text))))
         txtPulses.Text = CStr(OwnerTest.Pulses)
     End Sub
 

@@ -70,7 +70,7 @@ Public Class Application
 
     Public Sub Initialize2(ByRef qs As Quasi97.Application)
         'application initialization code...called before basic initialization
-        Dim dutMode As Short = CShort(DUTINTERFMODE.NORMALUNGND)
+        Dim dutMode As Short = DUTINTERFMODE.NORMALUNGND
         Dim myDBtable As String
 
         Try

@@ -849,7 +849,10 @@ Partial Public Class clsPulser
 
     Property HeadConnected() As Boolean
         Set(ByVal value As Boolean)
+            ' DirectDAC writes only while connected: the flag is set before the last bias goes
+            ' back, and cleared after the zero.
             If value Then
+                mvarHeadConnected = value
                 DirectDAC(False) = lastVBias
             Else
                 DirectDAC(False) = 0.0F
@@ -1085,7 +1088,7 @@ Partial Public Class clsPulser
 
     Public Property MeasWidth() As Byte
         Get
-            MeasWidth = Root.Item(mvarBaseAddr + Regs.TestWidthCTRL, TestWidthCTRL_.MEAS_W) \ &HFFUI
+            MeasWidth = Root.Item(mvarBaseAddr + Regs.TestWidthCTRL, TestWidthCTRL_.MEAS_W)
         End Get
         Set(ByVal value As Byte)
             If ValidateOption Then Exit Property

@@ -421,8 +421,7 @@ EndOfFor:
 				offset = DeviceObj.DACOffset
 				slope = Single.Parse(DeviceObj.EESPI.EEGetField(EEPROM.eVCalGain))
 			Else
-				offset = Single.Parse(DeviceObj.EESPI.EEGetField(EEPROM.eVCompOS + DeviceObj.CompGainSelecT))
-				slope = Single.Parse(DeviceObj.EESPI.EEGetField(EEPROM.eVCompGain + DeviceObj.CompGainSelecT))
+				DeviceObj.GetCompDACoffs(offset, slope)
 			End If
 			' CShort(True) is -1, so even modes pass -1 and odd modes pass 0.
 			If DeviceObj.ScanForComparatorChange(CShort((cmbScanMode.SelectedIndex And 1) = 0), old_thresh, cmbScanMode.SelectedIndex > 1) Then

@@ -248,7 +248,8 @@ Partial Friend Class frmPulserDiag
 		End If
 	End Sub
 	Private Sub Updatecomparator(ByRef Index As UShort)
-		DeviceObj.ComparatorThreshold(Index) = Single.Parse(txtComThresh(Index).Text)
+		' Text that is not a number is not sent; the box shows the threshold the device holds.
+		If IsNumeric(txtComThresh(Index).Text) Then DeviceObj.ComparatorThreshold(Index) = Single.Parse(txtComThresh(Index).Text)
 		txtComThresh(Index).Text = Round(DeviceObj.ComparatorThreshold(Index), 2).ToString
 		' Only indexes below 2 show a register; index 1 reads BaseAddress + &H22 + 1, the same
 		' register DetermineCompCalRange drives.
@@ -356,7 +357,7 @@ Partial Friend Class frmPulserDiag
 			ReDim InpV(NumSteps)
 			ReDim OpV(NumSteps)
 
-			If PrepareInputDevice(False, True, 10, "Please ensure that there is no load. Also the Rref and Rout are set in the eeprom") = MsgBoxResult.Cancel Then Exit Sub
+			If PrepareInputDevice(False, True, 10, "Please ensure that there is no load. Also the Rref and Rout are set in the eeprom") = MsgBoxResult.Cancel Then Exit Try
 
 			' Spreads the points evenly below the 4096 codes of the DAC, e.g. NumSteps = 7 gives
 			' StepVal 512.
@@ -401,8 +402,8 @@ Partial Friend Class frmPulserDiag
 		Catch ex As Exception
 			ExceptionHandler(ex, errModID, "VerifyCalc")
 		End Try
-		' Runs after normal completion or a caught exception: it releases the instrument and
-		' restores the buttons.
+		' Runs after normal completion, a Cancel at the prompt or a caught exception: it releases
+		' the instrument and restores the buttons.
 		PrepareInputDevice(True, True, 1, "")
 		cmdSubmit.Enabled = False
 		txtUserVal.Enabled = False

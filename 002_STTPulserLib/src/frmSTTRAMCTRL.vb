@@ -17,10 +17,13 @@ Friend Class frmSTTRAMCTRL
 
 
     Private Sub cmdCalAmp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCalAmp.Click
-        Dim oldamp, oldresistance As Int16
+        ' The settings Finally writes back are read here as well, so text that fails to parse
+        ' leaves them as they are.
+        Dim oldamp As Int16 = DeviceObj.QST.Barx2G3Parameters.AmplitudeGainSelect
+        Dim oldresistance As Int16 = DeviceObj.QST.Barx2G3Parameters.ResistanceGainSelect
         Dim i As Short
         Dim v As Single
-        Dim vInit As Single
+        Dim vInit As Single = DeviceObj.QST.QSTHardware.GetBias(DeviceObj.AssignedChannel)
         Dim OffsetToplimit, OffsetBotlimit, OffsetInc, OffsetRange, Offset As Double
 
         Dim GainToplimit, GainBotlimit, GainInc, GainRange As Single
@@ -28,8 +31,9 @@ Friend Class frmSTTRAMCTRL
         Dim c As Short
         Dim arg(), arI() As Double
         Dim args() As String
-        Dim useqstadc As Boolean
-        Dim oldstatus, skiploval As Boolean
+        Dim useqstadc As Boolean = DeviceObj.QST.Barx2G3Parameters.UseQSTADC
+        Dim oldstatus As Boolean
+        Dim skiploval As Boolean = DeviceObj.QST.QSTHardware.SkipAutoLoGainCal
         Dim vSaved As Single
         Dim SliderType As String
 
@@ -133,22 +137,27 @@ Friend Class frmSTTRAMCTRL
             DeviceObj.QST.Barx2G3Parameters.ResistanceGainSelect = oldresistance
             DeviceObj.CurrentSenseMode = oldstatus
             DeviceObj.QST.QSTHardware.SkipAutoLoGainCal = skiploval
+            DeviceObj.QST.Barx2G3Parameters.UseQSTADC = useqstadc
             DeviceObj.QST.QSTHardware.SetBias(DeviceObj.AssignedChannel, vInit)
         End Try
     End Sub
 
     Private Sub cmdCalibrateQSTOffs_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCalibrateQSTOffs.Click
+        ' What Finally and a failed calibration put back is read here as well, so a failure
+        ' before the sweep leaves the settings as they are.
         Dim i As Short
         Dim v As Single
-        Dim vInit As Single
+        Dim vInit As Single = DeviceObj.QST.QSTHardware.GetBias(DeviceObj.AssignedChannel)
         Dim OffsetToplimit, OffsetBotlimit, OffsetInc, OffsetRange, Offset As Double
-        Dim RFactorInit, RR As Single
+        Dim RFactorInit As Single = DeviceObj.RRef, RR As Single
+        Dim OffsetInit As Double = DeviceObj.QstBOffset
         Dim RegressionOffset, VIGain, gooness As Double
         Dim c As Short
         Dim arg(), arI() As Double
         Dim args() As String
-        Dim useqstadc As Boolean
-        Dim oldstatus, skiploval As Boolean
+        Dim useqstadc As Boolean = DeviceObj.QST.Barx2G3Parameters.UseQSTADC
+        Dim oldstatus As Boolean
+        Dim skiploval As Boolean = DeviceObj.QST.QSTHardware.SkipAutoLoGainCal
         Dim vSaved As Single
         Dim vDeposit, vDepositAdjust As Single
 
@@ -180,7 +189,8 @@ Friend Class frmSTTRAMCTRL
             ReDim arI(i - 1)
 
             RFactorInit = DeviceObj.RRef
-            ' Zeroed and set to 1 for the sweep. They are replaced only by a passing fit.
+            ' Zeroed and set to 1 for the sweep. A passing fit replaces them; a rejected fit or an
+            ' error puts the saved values back.
             DeviceObj.QstBOffset = 0
             DeviceObj.RRef = 1
             DeviceObj.CurrentSenseMode = True 'using sense mode
@@ -227,6 +237,8 @@ Friend Class frmSTTRAMCTRL
             lstCalibrateQSTVOffset.Items.Insert(0, "V R2 = " & Math.Round(gooness ^ 2, 2))
             If gooness ^ 2 < 0.95 Then
                 lstCalibrateQSTVOffset.Items.Insert(0, "The r2 is too low, please redo the calibration procedure. Calibration not set.")
+                DeviceObj.QstBOffset = OffsetInit
+                DeviceObj.RRef = RFactorInit
                 ' Exit Sub inside Try still runs Finally, so the bias and modes are restored.
                 Exit Sub
             Else
@@ -238,10 +250,13 @@ Friend Class frmSTTRAMCTRL
 
         Catch ex As Exception
             ExceptionHandler(ex, errModID, "cmdCalibrateQSTOffs_Click")
+            DeviceObj.QstBOffset = OffsetInit
+            DeviceObj.RRef = RFactorInit
 
         Finally
             DeviceObj.CurrentSenseMode = oldstatus
             DeviceObj.QST.QSTHardware.SkipAutoLoGainCal = skiploval
+            DeviceObj.QST.Barx2G3Parameters.UseQSTADC = useqstadc
             DeviceObj.QST.QSTHardware.SetBias(DeviceObj.AssignedChannel, vInit)
         End Try
     End Sub
@@ -261,14 +276,15 @@ Friend Class frmSTTRAMCTRL
         Dim RegressionOffset, gooness As Double
         Dim arg(), arI() As Double
         Dim args() As String
-        Dim useqstadc As Boolean
+        Dim useqstadc As Boolean = DeviceObj.QST.Barx2G3Parameters.UseQSTADC
         Dim skiploval As Boolean = DeviceObj.QST.QSTHardware.SkipAutoLoGainCal
         Dim vSaved As Single
         Dim vDeposit, vDepositAdjust As Single
         Dim SliderType As String
         Dim chnnl As Short
         Dim usecal As Boolean
-        Dim oldcal, oldoffset As String
+        Dim oldcal As String = DeviceObj.EESPI.EEGetField(EEFields.VoltageMult)
+        Dim oldoffset As String = DeviceObj.DACOffset
         Dim vSlope As Double
         Dim oldacum As Int16
         Try
@@ -369,9 +385,12 @@ Friend Class frmSTTRAMCTRL
 
         Catch ex As Exception
             ExceptionHandler(ex, errModID, "cmdCalibrateVBias")
+            DeviceObj.DACOffset = oldoffset
+            DeviceObj.EESPI.EESetField(EEFields.VoltageMult, oldcal)
         Finally
             DeviceObj.CurrentSenseMode = oldstatus
             DeviceObj.QST.QSTHardware.SkipAutoLoGainCal = skiploval
+            DeviceObj.QST.Barx2G3Parameters.UseQSTADC = useqstadc
             DeviceObj.QST.QSTHardware.SetBias(DeviceObj.AssignedChannel, vInit)
         End Try
     End Sub

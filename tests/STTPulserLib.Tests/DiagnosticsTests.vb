@@ -102,6 +102,8 @@ Public Class DiagnosticsTests
             Enter(diag._txtComThresh_1, "36")
             Press(diag.cmdGetCompOut)
             Assert.Equal("1", diag.lblGetCompOut.Text)
+            Enter(diag._txtComThresh_1, "abc") ' not a number: the box shows the threshold again
+            Assert.Equal("36", diag._txtComThresh_1.Text)
             qst.QSTHardware.SetField(0, 200)
             Press(diag.cmdGetCompOut)
             Assert.Equal("0", diag.lblGetCompOut.Text)
@@ -118,6 +120,10 @@ Public Class DiagnosticsTests
             diag.cmbScanMode.SelectedIndex = 2 ' comparator threshold, downward
             Press(diag.cmdScanThr)
             Assert.Equal(1000 * 50 / (qst.Tester.Cell.Rlow + 50), CDbl(diag.txtScanResult.Text), 1)
+            diag.chkFBRes.Checked = True ' the increased range, with its own comparator calibration
+            Enter(diag.txtDirectDAC, "5")
+            Press(diag.cmdScanThr)
+            Assert.Equal(1000 * 5 / (qst.Tester.Cell.Rlow + 50), CDbl(diag.txtScanResult.Text), 1)
         Finally
             diag.Close()
         End Try

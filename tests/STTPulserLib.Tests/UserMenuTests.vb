@@ -16,12 +16,20 @@ Public Class UserMenuTests
         Dim menu As frmSTTRAMCTRL = UserMenu(qst)
         Try
             qst.QuasiParameters.Start = True
+            qst.Barx2G3Parameters.UseQSTADC = True
             menu.txtQSTVOffs.Text = "-200;200;10;20" ' mV, where the cell holds its state
             AnsweringInputBox("STT-MRAM", qst.Tester.Cell.Rlow.ToString(), Sub() Press(menu.cmdCalibrateQSTOffs))
             Dim pulser As clsPulser = OptionOf(qst, 0).Hardware
             Assert.Equal(qst.Tester.Boards(0).RRef(0), pulser.RRef, 1)
             Assert.Equal(qst.Tester.Boards(0).SenseOffset(0), pulser.QstBOffset, 2)
             Assert.Equal("Calibration Successful.", menu.lstCalibrateQSTVOffset.Items(0))
+            Assert.True(qst.Barx2G3Parameters.UseQSTADC)
+
+            ' The resistor prompt cancelled: the calibration just made stays.
+            Dim rRef As Double = pulser.RRef, offset As Double = pulser.QstBOffset
+            AnsweringInputBox("STT-MRAM", "", Sub() Press(menu.cmdCalibrateQSTOffs))
+            Assert.Equal(rRef, pulser.RRef, 2)
+            Assert.Equal(offset, pulser.QstBOffset, 3)
         Finally
             menu.Close()
         End Try
@@ -35,6 +43,30 @@ Public Class UserMenuTests
             Press(menu.cmdCalibrateQSTOffs)
             Assert.StartsWith("The bias must be turned on", menu.lstCalibrateQSTVOffset.Items(0))
             Assert.Equal(1000.0, OptionOf(qst, 0).Hardware.RRef)
+        Finally
+            menu.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AmpGainCalibrationFitsTheCurrentAndPutsTheHostsSettingsBack()
+        Dim qst = NewTester()
+        Dim menu As frmSTTRAMCTRL = UserMenu(qst)
+        Try
+            qst.QuasiParameters.Start = True
+            qst.Barx2G3Parameters.UseQSTADC = True
+            qst.Barx2G3Parameters.AmplitudeGainSelect = 2
+            qst.QSTHardware.SetBias(0, 30)
+            menu.txtCalAmpG.Text = "-0.2;0.2" ' too few fields: nothing is changed
+            Press(menu.cmdCalAmp)
+            Assert.Equal(2S, qst.Barx2G3Parameters.AmplitudeGainSelect)
+            Assert.Equal(30.0F, qst.QSTHardware.GetBias(0))
+
+            menu.txtCalAmpG.Text = "-0.2;0.2;0.01;0.01"
+            Press(menu.cmdCalAmp)
+            Assert.Equal("Amp Gain = 1", menu.lstCalibrateQSTVOffset.Items(2)) ' the host's amplitude reads the low gain's voltage
+            Assert.True(qst.Barx2G3Parameters.UseQSTADC)
+            Assert.Equal(2S, qst.Barx2G3Parameters.AmplitudeGainSelect)
         Finally
             menu.Close()
         End Try

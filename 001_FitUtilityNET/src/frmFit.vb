@@ -190,10 +190,13 @@ Friend Class frmFit
                 grfData.PeFunction.ReinitializeResetImage()
                 grfData.Invalidate()
             End If
-            cmdAddFit.Enabled = True
         Catch ex As Exception
             Call ExceptionHandler("cmdAddFit", ex, ErrModID)
+            ' A fit that failed before its combo item was added leaves AllFits again, so item n
+            ' stays fit n - 2.
+            If AllFits.Count > cmbCurrentFit.Items.Count - 2 Then AllFits.RemoveAt(AllFits.Count - 1)
         End Try
+        cmdAddFit.Enabled = True
 
     End Sub
 
@@ -289,15 +292,19 @@ Friend Class frmFit
         Dim mfit As clsFit
         Dim sw As New Stopwatch
         cmdRedoFit.Enabled = False
-        If cmbCurrentFit.SelectedIndex < 2 Then Exit Sub
-        mfit = AllFits(cmbCurrentFit.SelectedIndex - 2)
-        mfit.Parameters = curParamSet
-        sw.Restart()
-        mfit.CalculateFit(chkApproxJacob.Checked)
-        lblTestTime.Text = CStr(sw.ElapsedMilliseconds)
-        mfit.GetFittedYData(yv)
-        PlotFit(cmbCurrentFit.SelectedIndex - 2, yv)
-        grdFitParams.Refresh()
+        Try
+            If cmbCurrentFit.SelectedIndex < 2 Then Exit Sub
+            mfit = AllFits(cmbCurrentFit.SelectedIndex - 2)
+            mfit.Parameters = curParamSet
+            sw.Restart()
+            mfit.CalculateFit(chkApproxJacob.Checked)
+            lblTestTime.Text = CStr(sw.ElapsedMilliseconds)
+            mfit.GetFittedYData(yv)
+            PlotFit(cmbCurrentFit.SelectedIndex - 2, yv)
+            grdFitParams.Refresh()
+        Catch ex As Exception
+            Call ExceptionHandler("cmdRedoFit", ex, ErrModID)
+        End Try
         cmdRedoFit.Enabled = True
     End Sub
 

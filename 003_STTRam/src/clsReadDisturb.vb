@@ -484,6 +484,15 @@ Public Class clsReadDisturb
         Dim savedhqst As Boolean = qst.Barx2G3Parameters.UseQSTADC
         Dim savedslac As Boolean = qst.QSTHardware.SkipAutoLoGainCal
 
+        ' The channels are assigned before their biases and sense mode are saved.
+        Select Case qst.QSTHardware.MRChannel
+            Case 0
+                mrchannel = 0
+                tempch = 1
+            Case 1
+                mrchannel = 1
+                tempch = 0
+        End Select
 
         pulse(mrchannel) = qst.QSTHardware.GetReadBias(mrchannel)
         If IsMultiPulsers Then
@@ -500,16 +509,6 @@ Public Class clsReadDisturb
 
             ' The newest result always goes to the front of colResults.
             colResults.Insert(0, results)
-
-
-            Select Case qst.QSTHardware.MRChannel
-                Case 0
-                    mrchannel = 0
-                    tempch = 1
-                Case 1
-                    mrchannel = 1
-                    tempch = 0
-            End Select
 
             qst.Barx2G3Parameters.UseQSTADC = True
             qst.QSTHardware.SkipAutoLoGainCal = True
@@ -544,9 +543,10 @@ Public Class clsReadDisturb
                 Next
             End With
 
+            ' Row r counts the flips whose time rounds to r bins below, so it is labelled r * timep.
             With results.Data.Rows
                 For i = 1 To mvarTimeBins
-                    .Add(New Object() {0 + timep * (1 + i)})
+                    .Add(New Object() {0 + timep * (i - 1)})
                 Next
             End With
 

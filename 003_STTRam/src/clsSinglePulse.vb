@@ -176,9 +176,10 @@ Public Class clsSinglePulse
             ' This allows four phase widths, one full pattern, before polling the run status.
             stpw.Wait(4 * mvarPulseWidth / 1000) 'Wait for pulses to start
             stpw.Reset()
-            ' The wait is capped at 2 * Pulses * (PulseWidth + 1) / 1000 ms even if the pulser
-            ' still reports running. For example, 100 pulses of 9 us allow 2 ms.
-            Do While Pulsers(CurChan).CheckRunStatus And Not AbortTest And stpw.ElapsedTimems < (2 * Pulses) * (mvarPulseWidth + 1) / 1000
+            ' The wait is capped at the four phases of each pulse, 4 * Pulses * (PulseWidth + 1) /
+            ' 1000 ms, even if the pulser still reports running. For example, 100 pulses of 9 us
+            ' allow 4 ms.
+            Do While Pulsers(CurChan).CheckRunStatus And Not AbortTest And stpw.ElapsedTimems < (4 * Pulses) * (mvarPulseWidth + 1) / 1000
                 ' The UI is pumped only when the estimated run exceeds 100 ms, so short runs are
                 ' not slowed by message handling.
                 If (Pulses * 4) * (mvarPulseWidth + 1) / 1000.0 > 100 Then System.Windows.Forms.Application.DoEvents()
@@ -348,7 +349,11 @@ Public Class clsSinglePulse
         Dim SenseMode As Boolean
         Dim TestStress As Boolean
         Dim UseQSTADC As Boolean
+        Dim CurrentHField As Single
+        Dim StateSaved As Boolean = False
 
+        ' The ADC choice is forced on for this test and put back in Finally.
+        Dim orgUseQSTADC = qst.Barx2G3Parameters.UseQSTADC
         Try
             'Reset the results buffer
             If qst.OptionsParameters.AutoClearResults Then ClearResults()
@@ -359,8 +364,6 @@ Public Class clsSinglePulse
             colResults.Insert(0, rc)
             AbortTest = qst.quasiParameters.AbortTest
 
-            ' The ADC choice is forced on for this test and put back at the end.
-            Dim orgUseQSTADC = qst.Barx2G3Parameters.UseQSTADC
             qst.Barx2G3Parameters.UseQSTADC = True
             qst.QSTHardware.SkipAutoLoGainCal = False
 
@@ -384,7 +387,7 @@ Public Class clsSinglePulse
             If IsMultiPulsers Then
                 CurrentBias(OtherChan) = qst.QSTHardware.GetReadBias(OtherChan)
             End If
-            Dim CurrentHField = If(QPSSplit IsNot Nothing, QPSSplit.GetField(), qst.QSTHardware.GetField(Nothing))
+            CurrentHField = If(QPSSplit IsNot Nothing, QPSSplit.GetField(), qst.QSTHardware.GetField(Nothing))
 
             With rc.Data.Columns
                 .Clear()
@@ -393,6 +396,7 @@ Public Class clsSinglePulse
             End With
 
             SenseMode = Pulsers(CurChan).CurrentSenseMode
+            StateSaved = True
             ' The voltage bias mode is switched only when the pulser was not already in sense
             ' mode, and switched back under the same condition below.
             If SenseMode = False Then GVBiasMode(True)
@@ -441,23 +445,26 @@ Public Class clsSinglePulse
             End If
 
             If TestStress Then Stress.RunStress(StressTest.PostTest)
-
-            If SenseMode = False Then GVBiasMode(False)
-
-            ' Bias and field are restored to the values captured before the test.
-            qst.QSTHardware.SetBias(CurChan, CurrentBias(CurChan))
-            If IsMultiPulsers Then
-                qst.QSTHardware.SetBias(OtherChan, CurrentBias(OtherChan))
-            End If
-
-            If QPSSplit IsNot Nothing Then
-                QPSSplit.SetField(CurrentHField)
-            Else
-                qst.QSTHardware.SetField(Nothing, CurrentHField)
-            End If
-            qst.Barx2G3Parameters.UseQSTADC = orgUseQSTADC
         Catch exc As Exception
             ExceptionHandler("RunTest", exc, ERRModID)
+        Finally
+            ' After an error too, once they were captured.
+            If StateSaved Then
+                If SenseMode = False Then GVBiasMode(False)
+
+                ' Bias and field are restored to the values captured before the test.
+                qst.QSTHardware.SetBias(CurChan, CurrentBias(CurChan))
+                If IsMultiPulsers Then
+                    qst.QSTHardware.SetBias(OtherChan, CurrentBias(OtherChan))
+                End If
+
+                If QPSSplit IsNot Nothing Then
+                    QPSSplit.SetField(CurrentHField)
+                Else
+                    qst.QSTHardware.SetField(Nothing, CurrentHField)
+                End If
+            End If
+            qst.Barx2G3Parameters.UseQSTADC = orgUseQSTADC
         End Try
     End Sub
 

@@ -301,7 +301,7 @@ Public Class clsWriteProb
                 sw.Reset()
                 QSTProgress(Me) = CSng(1) * Cnt / totCNT
                 Do While Pulsers(CurChan).CheckRunStatus And Not AbortTest And _
-                sw.ElapsedTimems < (2 * Cycles) * (PulseWidth + 1) / 1000
+                sw.ElapsedTimems < (4 * Cycles) * (PulseWidth + 1) / 1000
                     ' DoEvents is called only when the estimated burst exceeds 100 ms, so short
                     ' bursts are not slowed down.
                     If 4 * Cycles * (PulseWidth + 1) / 1000.0 > 100 Then

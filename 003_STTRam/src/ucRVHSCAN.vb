@@ -324,8 +324,8 @@ Public Class ucRVHSCAN
     End Sub
 
     Private Sub txtCycles_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCycles.Leave
-        ' The same CShort range and rounding apply to Cycles.
-        If IsNumeric(txtCycles.Text) Then OwnerTest.Cycles = CShort(txtCycles.Text)
+        ' CInt rounds Cycles the same way; a count outside 1 to 1000 is refused by the test.
+        If IsNumeric(txtCycles.Text) Then OwnerTest.Cycles = CInt(txtCycles.Text)
         txtCycles.Text = CStr(OwnerTest.Cycles)
     End Sub
 

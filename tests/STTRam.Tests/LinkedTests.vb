@@ -205,6 +205,10 @@ Public Class LinkedTests
         Assert.All(r.GetDataColumn(2).Zip(expected, Function(m, e) m / e), Sub(q) Assert.InRange(q, 0.99F, 1.01F))
         Assert.Equal({-200.0F, -100.0F, 0.0F, 100.0F, 200.0F}, r.GetDataColumn(1).Take(5))
         Assert.Equal("", Messages())
+
+        TypeInto(form, "txtCycles", "40000")
+        Assert.Contains("Cycles. 40000 is out of range", Messages())
+        Assert.Equal("1", Find(Of TextBox)(form, "txtCycles").Text)
     End Sub
 
     ''' <summary>When a form named name shows (a modal dialog), act on it.</summary>

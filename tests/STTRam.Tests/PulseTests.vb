@@ -105,6 +105,15 @@ Public Class PulseTests
         TypeInto(form, "txtPulseAmp", "2500")
         Assert.Contains("PulseAmplitude. 2500 is out of range", Messages())
         Assert.Equal(-500.0F, sp.PulseAmplitude)
+
+        ' H Bias left empty: the run stops with the error, and the bias and ADC choice are put back.
+        qst.Barx2G3Parameters.UseQSTADC = False
+        Dim bias As Single = qst.QSTHardware.GetReadBias(0)
+        SetParams(sp, "H Bias (Oe)=")
+        Quasi97.TestShell.RunTestNET(sp)
+        Assert.Contains("Nullable object must have a value", Messages())
+        Assert.Equal(bias, qst.QSTHardware.GetReadBias(0))
+        Assert.False(qst.Barx2G3Parameters.UseQSTADC)
     End Sub
 
     <Fact>
@@ -240,6 +249,7 @@ Public Class PulseTests
         Assert.Equal({"Time (ms)", "V Bias 285", "V Bias 295", "V Bias 305"}, r.Data.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
         ' Median times of the law: 21.5, 4.8 and 1.1 ms.
         Dim medians = AssertHoldLaw(r, {285, 295, 305}, 1, 30)
+        Assert.Equal({0.0F, 1.0F, 2.0F}, r.GetDataColumn(0).Take(3)) ' row k: k bins of 1 ms
         Assert.True(medians(0) > medians(1) AndAlso medians(1) > medians(2), String.Join(",", medians))
         Assert.Same(r.Results, form.grdStats.DataSource)
         For c = 1 To 3
@@ -265,7 +275,9 @@ Public Class PulseTests
                   "Averages=1", "Measure=Rh")
         Dim p0 = New Single(3) {}
         Pulser(0).GetPhasePattern(p0(0), p0(1), p0(2), p0(3))
+        qst.QSTHardware.SetBias(1, 15)
         Quasi97.TestShell.RunTestNET(rd)
+        Assert.Equal(15.0F, qst.QSTHardware.GetReadBias(1)) ' the MR channel's bias put back
 
         AssertHoldLaw(rd.colResults(0), {305}, 1, 20)
         Dim p1 = New Single(3) {}

@@ -362,11 +362,17 @@ Public Class clsVSwitch2
 
     End Sub
     Public Overrides Sub RunTest()
+        Dim PulserIDX As Short
+        Dim OtherPulser As Short
+        Dim V_Bias_other(1) As Single
+        Dim CurrentField As Single
+        Dim oldComparatorState As Boolean
+        Dim StateSaved As Boolean = False
+        ' The ADC selection is saved and forced off for the test. Finally puts it back.
+        Dim varUseQSTADC As Boolean = qst.Barx2G3Parameters.UseQSTADC
         Try
             Dim V As Single
             Dim sw As New CStopWatchMM
-            Dim PulserIDX As Short
-            Dim OtherPulser As Short
             Dim NewR As New ResultNet
             Dim vBiasSet As Single
             NewR.DataValueToIgnore = 0.000001
@@ -378,9 +384,6 @@ Public Class clsVSwitch2
             sw.Reset()
             colResults.Insert(0, NewR)
 
-            ' The ADC selection is saved and forced off for the test. It is put back near the end
-            ' of the run.
-            Dim varUseQSTADC As Boolean = qst.Barx2G3Parameters.UseQSTADC
             qst.Barx2G3Parameters.UseQSTADC = False
             qst.QSTHardware.SkipAutoLoGainCal = False
             Dim StressOn As Boolean = Stress.HasEnabledStressItems
@@ -399,21 +402,18 @@ Public Class clsVSwitch2
                     PulserIDX = 1
                     OtherPulser = 0
             End Select
-            Dim V_Bias_other(1) As Single
-
             ' Read biases are captured before any SetBias so both pulsers can be returned to them
             ' afterwards.
             V_Bias_other(PulserIDX) = qst.QSTHardware.GetReadBias(PulserIDX)
             If IsMultiPulsers Then V_Bias_other(OtherPulser) = qst.QSTHardware.GetReadBias(OtherPulser)
 
-            Dim CurrentField As Single
             If QPSSplit IsNot Nothing Then
                 CurrentField = QPSSplit.GetField
             Else
                 CurrentField = qst.QSTHardware.GetField
             End If
-            Dim oldComparatorState As Boolean
             oldComparatorState = Pulsers(PulserIDX).CurrentSenseMode
+            StateSaved = True
             ' The comparator is switched on only if it was off. It is switched back off at the end
             ' only in that case.
             If Not oldComparatorState Then GCurrentSenseMode(True)
@@ -466,14 +466,16 @@ Public Class clsVSwitch2
                     mvarAutoVBiasSet = vBiasSet
                 End If
             End If
-            If QPSSplit IsNot Nothing Then QPSSplit.SetField(mvarResetField)
+            If QPSSplit IsNot Nothing Then QPSSplit.SetField(mvarResetField) Else qst.QSTHardware.SetField(, mvarResetField)
 
             ' Measured after the reset field is applied. This resistance feeds the threshold
             ' currents and is reported as Init Rh.
             res = MeasureQSTRes(255, PulserIDX, Channels.RD)
+            ' HBias must hold a value.
             If QPSSplit IsNot Nothing Then
-                ' HBias must hold a value whenever QPSSplit is present.
                 QPSSplit.SetField(mvarHBias.Value)
+            Else
+                qst.QSTHardware.SetField(, mvarHBias.Value)
             End If
 
 
@@ -588,22 +590,24 @@ Public Class clsVSwitch2
             If (Not AbortTest) And (Not qst.QuasiParameters.ProductionMode) Then
                 qst.QuasiParameters.LogResults(Me)
             End If
-            ' The run finishes by restoring the ADC selection, comparator mode, both read biases
-            ' and the field that were captured at the start.
             If StressOn Then Stress.RunStress(clsStress.eCallPoint.atForever)
-            'store info here:
-            qst.Barx2G3Parameters.UseQSTADC = varUseQSTADC
-            If Not oldComparatorState Then GCurrentSenseMode(False)
-            qst.QSTHardware.SetBias(PulserIDX, V_Bias_other(PulserIDX))
-            If IsMultiPulsers Then qst.QSTHardware.SetBias(OtherPulser, V_Bias_other(OtherPulser))
-            If QPSSplit IsNot Nothing Then
-                QPSSplit.SetField(CurrentField)
-            Else
-                qst.QSTHardware.SetField(, CurrentField)
-            End If
-
         Catch ex As Exception
             ExceptionHandler("RunTest", ex, ERRModID)
+        Finally
+            ' The run finishes, after an error too, by restoring the ADC selection and, once they
+            ' were captured, the comparator mode, both read biases and the field.
+            'store info here:
+            qst.Barx2G3Parameters.UseQSTADC = varUseQSTADC
+            If StateSaved Then
+                If Not oldComparatorState Then GCurrentSenseMode(False)
+                qst.QSTHardware.SetBias(PulserIDX, V_Bias_other(PulserIDX))
+                If IsMultiPulsers Then qst.QSTHardware.SetBias(OtherPulser, V_Bias_other(OtherPulser))
+                If QPSSplit IsNot Nothing Then
+                    QPSSplit.SetField(CurrentField)
+                Else
+                    qst.QSTHardware.SetField(, CurrentField)
+                End If
+            End If
         End Try
     End Sub
     Public Overrides Sub GetSeriesColor(ByVal Ridx As Integer, ByVal dataColIDX As Integer, ByRef cl As System.Drawing.Color, ByRef LineType As Integer)

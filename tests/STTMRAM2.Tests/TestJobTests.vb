@@ -56,6 +56,20 @@ Public Class TestJobTests
         Assert.Equal(5.0F, vs.SweepIncrement)
         TypeInto(form, "txtBias", "-")
         Assert.Null(vs.VBias)
+        ' A run with V Bias empty stops with the error and puts the ADC choice and the pulser's mode back.
+        qst.Barx2G3Parameters.UseQSTADC = True
+        Dim senseMode As Boolean = Pulser(0).CurrentSenseMode
+        Quasi97.TestShell.RunTestNET(vs)
+        Assert.Contains("Nullable object must have a value", Messages())
+        Assert.True(qst.Barx2G3Parameters.UseQSTADC)
+        Assert.Equal(senseMode, Pulser(0).CurrentSenseMode)
+
+        ' A tester without the splitter: the reset field reaches the cell through the host.
+        GetType(STTMRAM2.Application).Assembly.GetType("STTMRAM2.modMain").GetField("QPSSplit").SetValue(Nothing, Nothing)
+        TypeInto(form, "txtBias", "40")
+        qst.QSTHardware.SetField(0, -300)
+        Quasi97.TestShell.RunTestNET(vs)
+        Assert.InRange(CDbl(vs.colResults(0).GetResult("Init Rh (Ohm)")), 0.99 * cell.Rhigh, 1.01 * cell.Rhigh)
     End Sub
 
     <Fact>

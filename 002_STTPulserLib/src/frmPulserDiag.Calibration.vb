@@ -210,28 +210,30 @@ EndOfFor:
                 For i = 1 To CalPts
                     ' Each point sits in the middle of its slot: DACMin 0, DACMax 4095 and CalPts
                     ' 4 give a step of 1024 and codes 512, 1536, 2560, 3584.
-                    .DirectDAC = CSng(DACMin + caldac / 2 + (i - 1) * caldac)
+                    .DirectDAC(True) = CSng(DACMin + caldac / 2 + (i - 1) * caldac)
                     out_scale = 0
                     loopcount = 0
                     Thresh = 0
                     ' Alternates an upward and a downward scan and averages both crossings. Each
-                    ' later scan starts 128 codes short of the last crossing to save time.
+                    ' later scan starts 128 codes short of the last crossing, within 0..4095, to
+                    ' save time.
                     For k = 0 To CShort(txtCompAvg.Text) - 1
                         If .ScanForComparatorChange(1, ComThresh, True, Thresh) Then
                             out_scale = out_scale + ComThresh
-                            Thresh = CUShort(ComThresh + 128)
+                            Thresh = CUShort(Min(ComThresh + 128, 4095))
                             loopcount = loopcount + 1
                         End If
                         If .ScanForComparatorChange(-1, ComThresh, True, Thresh) Then
                             out_scale = out_scale + ComThresh
-                            Thresh = CUShort(ComThresh - 128)
+                            Thresh = CUShort(Max(ComThresh - 128, 0))
                             loopcount = loopcount + 1
                         End If
                     Next
-                    ' If no scan found a change, loopcount is 0 and the result is NaN.
+                    ' A point where no scan found a change is skipped, leaving j unchanged.
+                    If loopcount = 0 Then Continue For
                     out_scale = out_scale / loopcount
                     DACValue(j) = out_scale
-                    lstStatus.Items.Insert(0, "DAC 0x" & CUShort(.DirectDAC).ToString("X3") & _
+                    lstStatus.Items.Insert(0, "DAC 0x" & CUShort(.DirectDAC(True)).ToString("X3") & _
                             " Thresh=0x" & CUShort(out_scale).ToString("X3"))
 
                     If chkCalnoDMM.Checked Then

@@ -279,8 +279,9 @@ Friend Class frmSTTRAMCTRL
         Dim useqstadc As Boolean = DeviceObj.QST.Barx2G3Parameters.UseQSTADC
         Dim skiploval As Boolean = DeviceObj.QST.QSTHardware.SkipAutoLoGainCal
         Dim vSaved As Single
-        Dim vDeposit, vDepositAdjust As Single
-        Dim SliderType As String
+        Dim vDeposit As Single = DeviceObj.QST.QSTHardware.LowGainOffsetAdditional(DeviceObj.MeasChannel)
+        Dim vDepositAdjust As Single = DeviceObj.QST.QSTHardware.DCGainAdditional(DeviceObj.MeasChannel)
+        Dim SliderType As String = DeviceObj.QST.Barx2G3Parameters.SliderType
         Dim chnnl As Short
         Dim usecal As Boolean
         Dim oldcal As String = DeviceObj.EESPI.EEGetField(EEFields.VoltageMult)
@@ -392,6 +393,9 @@ Friend Class frmSTTRAMCTRL
             DeviceObj.QST.QSTHardware.SkipAutoLoGainCal = skiploval
             DeviceObj.QST.Barx2G3Parameters.UseQSTADC = useqstadc
             DeviceObj.QST.QSTHardware.SetBias(DeviceObj.AssignedChannel, vInit)
+            DeviceObj.QST.Barx2G3Parameters.SliderType = SliderType
+            DeviceObj.QST.QSTHardware.DCGainAdditional(DeviceObj.MeasChannel) = vDepositAdjust
+            DeviceObj.QST.QSTHardware.LowGainOffsetAdditional(DeviceObj.MeasChannel) = vDeposit
         End Try
     End Sub
 

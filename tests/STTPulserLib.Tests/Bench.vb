@@ -57,6 +57,15 @@ Friend Module Bench
                      End Sub, action)
     End Sub
 
+    ''' <summary>Runs action while a user presses the button answer in every message box.</summary>
+    Sub AnsweringMsgBox(ByVal answer As String, ByVal action As Action)
+        WhileTicking(Sub()
+                         For Each f In System.Windows.Forms.Application.OpenForms.OfType(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
+                             f.Controls.OfType(Of Button)().First(Function(b) b.Text = answer).PerformClick()
+                         Next
+                     End Sub, action)
+    End Sub
+
     ''' <summary>Runs action while the diagnostics' manual meter entry is answered with what a meter on board 0's output shows.</summary>
     Sub ReadingTheMeter(ByVal qst As Quasi97.Application, ByVal diag As frmPulserDiag, ByVal action As Action)
         WhileTicking(Sub()

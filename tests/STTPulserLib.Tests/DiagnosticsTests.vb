@@ -222,6 +222,25 @@ Public Class DiagnosticsTests
     End Sub
 
     <Fact>
+    Public Sub ComparatorCalibrationWithoutAMeterFitsTheBoardsComparator()
+        Dim qst = NewTester()
+        Dim diag As frmPulserDiag = OpenDiagnostics(qst)
+        Try
+            Dim pulser As clsPulser = OptionOf(qst, 0).Hardware
+            diag.chkCalnoDMM.Checked = True
+            diag.txtCompSteps.Text = "20" ' the first and last points within 128 codes of the threshold's ends
+            ' The resistance asked for is the cell's, which the current runs through.
+            AnsweringInputBox("SttPulserLib", qst.Tester.Cell.Rlow.ToString(), Sub() Press(diag.cmdCalibrateComp))
+            Dim offs, gain As Single
+            pulser.GetCompDACoffs(offs, gain)
+            Assert.Equal(qst.Tester.Boards(0).CompGain(0, pulser.CompGainSelecT), gain, 1)
+            Assert.Equal(qst.Tester.Boards(0).CompOffset, offs, 0)
+        Finally
+            diag.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub VerifyCalFitsTheOutputAgainstTheMeterAndWritesItsCsv()
         Dim qst = NewTester()
         Dim diag As frmPulserDiag = OpenDiagnostics(qst)

@@ -73,6 +73,28 @@ Public Class UserMenuTests
     End Sub
 
     <Fact>
+    Public Sub PulserBiasCalibrationFitsTheDacOffsetAndPutsTheFrontEndsCalibrationBack()
+        Dim qst = NewTester()
+        Dim menu As frmSTTRAMCTRL = UserMenu(qst)
+        Try
+            qst.QuasiParameters.Start = True
+            Dim pulser As clsPulser = OptionOf(qst, 0).Hardware
+            pulser.DACOffset = 100 ' a wrong calibration
+            qst.QSTHardware.DCGainAdditional(0) = 1.05F ' the host's own calibration of its low gain
+            qst.QSTHardware.LowGainOffsetAdditional(0) = 0.3F
+            qst.Barx2G3Parameters.SliderType = 2
+            AnsweringMsgBox("Yes", Sub() Press(menu.cmdCalibrateVBias)) ' with the load: the offset alone is fitted
+            Assert.Equal("Pulser VBias Calibration Successful.", menu.lstCalibrateQSTVOffset.Items(0))
+            Assert.Equal(qst.Tester.Boards(0).DacOffset(0), pulser.DACOffset, 1)
+            Assert.Equal(1.05F, qst.QSTHardware.DCGainAdditional(0))
+            Assert.Equal(0.3F, qst.QSTHardware.LowGainOffsetAdditional(0))
+            Assert.Equal(2S, qst.Barx2G3Parameters.SliderType)
+        Finally
+            menu.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AutoCalIsenseOffsetsFindsTheSenseOffset()
         Dim qst = NewTester()
         Dim menu As frmSTTRAMCTRL = UserMenu(qst)

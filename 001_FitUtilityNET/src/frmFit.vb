@@ -514,9 +514,9 @@ Friend Class frmFit
     End Sub
 
     Private Sub txtDelaymS_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDelaymS.Leave
-        ' Single.Parse throws on empty or non-numeric text, and nothing in this handler catches
-        ' it.
-        gStepDelaymS = Single.Parse(txtDelaymS.Text)
+        ' Empty or non-numeric text leaves the delay as it is, and the box shows it again.
+        Dim delay As Single
+        If Single.TryParse(txtDelaymS.Text, delay) Then gStepDelaymS = delay Else txtDelaymS.Text = CStr(gStepDelaymS)
     End Sub
 
 End Class

@@ -47,6 +47,9 @@ Public Class FitWindowTests
             Assert.Equal(2, frm.cmbCurrentFit.SelectedIndex) ' the stored fit
             frm.chkStep.Checked = True
             gStepDelaymS = 0
+            frm.txtDelaymS.Text = "" ' cleared and left: the delay stays, and the box shows it
+            GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.txtDelaymS, {EventArgs.Empty})
+            Assert.Equal("0", frm.txtDelaymS.Text)
             frm.lstErrors.Items.Clear()
 
             frm.cmdRedoFit.PerformClick()

@@ -409,14 +409,14 @@ Public Class clsReadDisturb
             mvarCycles = RS("Cycles")
             mvarResetField = RS("HReset")
             mvarAverages = RS("Average")
-            TMR = CSng(RS("TMR"))
+            NullableFromDB(RS("TMR"), TMR)
             mvarThreshold = RS("Threshold")
             mvarTimeout = RS("TimeOut")
             mvarResetOption = RS("ResetOption")
             mvarPulseAmp = RS("PulseAmp")
             mvarPulseWidth = RS("PulseWidth")
             mvarTimeBins = RS("TimeBins")
-            mvarHBias = CSng(RS("HBias"))
+            NullableFromDB(RS("HBias"), mvarHBias)
             mvarMeasureSign = RS("MeasureSign")
             Smoothing = RS("Smoothing")
             mvarMeasVBias = RS("MeasVBias")
@@ -730,14 +730,14 @@ Public Class clsReadDisturb
             row("Cycles") = mvarCycles
             row("HReset") = mvarResetField
             row("Average") = mvarAverages
-            row("TMR") = TMR
+            row("TMR") = NullableToDB(TMR)
             row("Threshold") = mvarThreshold
             row("Timeout") = mvarTimeout
             row("ResetOption") = mvarResetOption
             row("PulseAmp") = mvarPulseAmp
             row("PulseWidth") = mvarPulseWidth
             row("TimeBins") = mvarTimeBins
-            row("HBias") = mvarHBias
+            row("HBias") = NullableToDB(mvarHBias)
             row("MeasureSign") = mvarMeasureSign
             row("Smoothing") = Smoothing
             row("MeasVBias") = mvarMeasVBias

@@ -1015,8 +1015,9 @@ Public Class clsErrorRateSweep
                 indexmax = indexmin
                 If (indexmin < rslt.Data.Rows.Count And indexmin >= 0) Then
                     ' fitEnd is compared against column 1, which is in percent. fitStart, by
-                    ' contrast, is compared against column 2, which is a fraction.
-                    While (CType(rslt.Data.Rows(indexmax)(1), Single) < Me.fitEnd)   'Find first tprob value above end
+                    ' contrast, is compared against column 2, which is a fraction. The window also
+                    ' ends at the first extrapolated row, which carries 0 in column 1.
+                    While (CType(rslt.Data.Rows(indexmax)(1), Single) < Me.fitEnd) And (CType(rslt.Data.Rows(indexmax)(1), Single) > 0)   'Find first tprob value above end
                         indexmax = indexmax + 1
                         If (indexmax >= rslt.Data.Rows.Count) Then
                             Exit While

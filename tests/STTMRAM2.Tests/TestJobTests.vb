@@ -117,6 +117,11 @@ Public Class TestJobTests
         TypeInto(form, "tbT5", "150")
         Assert.Contains("ResetPulseWidth is out of range", Messages())
         Assert.Equal(1.0, sw.t5)
+
+        ' A sweep that ends short of fitEnd (50 %), reset at 500 mV: the probability fit keeps to the measured rows.
+        SetParams(sw, "Sweep From=330", "Sweep To=350", "Sweep Inc=2", "Asymmetric=True")
+        Quasi97.TestShell.RunTestNET(sw)
+        Assert.InRange(CDbl(sw.colResults(0).GetResult("Thermal Constant")), 0.9 * a, 1.1 * a)
     End Sub
 
     <Fact>
